@@ -1,8 +1,13 @@
+Imports DevExpress.XtraEditors
 Imports DevExpress.XtraEditors.Repository
 
-Public Class CDateEdit
+''' <summary>
+''' 日期时间选择器
+''' </summary>
+Public Class CDateEdit : Inherits DateEdit
 
     ''' <summary>
+    ''' Container overload for the designer, which passes its components collection here.
     ''' Adding the editor to the container lets the container dispose it along with itself.
     ''' </summary>
     Public Sub New(ByVal container As System.ComponentModel.IContainer)

@@ -909,7 +909,7 @@ Public Class CGridControl
         Dim htmls As String
         Dim reader As IO.StreamReader
         Dim rstream As System.IO.Stream
-        Dim uristr As New Uri("https://gps.example/tms/server/app/gps.php?fun=getMeters&car_id=" + carid + "&stime=" + stime + "&etime=" + etime)
+        Dim uristr As New Uri(My.Settings.GpsUrl + "?fun=getMeters&car_id=" + carid + "&stime=" + stime + "&etime=" + etime)
         httpReqs = System.Net.HttpWebRequest.CreateDefault(uristr)
         httpReqs.Method = "POST"
         httpResp = httpReqs.GetResponse()
@@ -951,7 +951,7 @@ Public Class CGridControl
             Dim htmls As String
             Dim reader As IO.StreamReader
             Dim rstream As System.IO.Stream
-            Dim uristr As New Uri("https://gps.example/tms/server/app/gps.php?fun=getGroupCar&gid=" + gpsID)
+            Dim uristr As New Uri(My.Settings.GpsUrl + "?fun=getGroupCar&gid=" + gpsID)
             httpReqs = System.Net.HttpWebRequest.CreateDefault(uristr)
             httpReqs.Method = "POST"
             httpResp = httpReqs.GetResponse()

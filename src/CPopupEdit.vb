@@ -8,7 +8,7 @@ Public Class CPopupEdit
     Public selectedRow As DataRow
     Private _TypeCode As String
 
-    <ComponentModel.Browsable(True)> _
+    <System.ComponentModel.Browsable(True)> _
     Public Property TypeCode() As String
         Get
             Return _TypeCode

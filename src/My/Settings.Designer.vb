@@ -43,6 +43,15 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://gps.example/tms/server/app/gps.php")>  _
+        Public ReadOnly Property GpsUrl() As String
+            Get
+                Return CType(Me("GpsUrl"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 

@@ -1,0 +1,16 @@
+''' <summary>
+''' The colour schemes of CButton.ButtonColor.
+''' </summary>
+Public Enum buttonColor
+    蓝色
+    白色
+    紫黄色色
+    黄色
+    黑色
+    绿色
+    灰色
+    橙色
+    紫色
+    水绿
+    红色
+End Enum
