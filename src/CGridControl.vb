@@ -1998,8 +1998,8 @@ Public Class CGridControl
             AutoCalc(row, e.Column.FieldName.ToUpper())
         End If
 
-        If Not ChangedColumns.Contains(e.Column.Caption.ToUpper()) Then
-            ChangedColumns.Add(e.Column.Caption.ToUpper())
+        If Not ChangedColumns.Contains(e.Column.FieldName.ToUpper()) Then
+            ChangedColumns.Add(e.Column.FieldName.ToUpper())
         End If
 
     End Sub
