@@ -73,7 +73,7 @@ Friend Module TestSupport
     End Sub
 
     Public Sub Press(ByVal f As Form, ByVal buttonText As String)
-        For Each b As ButtonBase In FindAll(Of ButtonBase)(f)
+        For Each b As Button In FindAll(Of Button)(f)
             If b.Text.Replace("&", "").StartsWith(buttonText) Then
                 b.PerformClick()
                 Return
