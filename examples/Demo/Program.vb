@@ -43,6 +43,7 @@ Public Class OrderModule
     Private WithEvents btnClose As New CCloseButton
 
     Public Sub New()
+        Size = New Size(980, 540)
         grid.BizType = "ORDER"
         grid.ShowRowNumber = True
         grid.SetBounds(10, 45, 960, 480)
@@ -59,11 +60,11 @@ Public Class OrderModule
         Dim dt As DataTable = UIProxy.ExecuteQuery("CommonBiz", "GetDataBySql", grid.SQL).Tables(0)
         dt.TableName = grid.BizTable
         grid.DataSource = dt
-        ShowNormalMsg("已加载 " & dt.Rows.Count & " 条订单")
     End Sub
 
     Private Sub btnRefresh_Click(sender As Object, e As EventArgs) Handles btnRefresh.Click
         DoRefresh()
+        ShowNormalMsg("已加载 " & DirectCast(grid.DataSource, DataTable).Rows.Count & " 条订单")
     End Sub
 
     Private Sub btnClose_Click(sender As Object, e As EventArgs) Handles btnClose.Click

@@ -20,9 +20,9 @@ INSERT INTO GRID_CAR (INTER_ID,BIZ_TYPE,COL_FIELD,COL_CAPTION,COL_SEQ,COL_WIDTH,
   (2,'ORDER','CARGO','货物',1,80,'文本','可编辑',NULL,'CARGO',NULL,NULL,NULL,NULL,NULL,NULL,NULL,NULL),
   (3,'ORDER','DRIVER','司机',2,80,'文本','可编辑',NULL,NULL,'DRIVER',NULL,NULL,NULL,NULL,NULL,NULL,NULL),
   (4,'ORDER','TRUCK_NO','车牌',3,90,'文本','可编辑',NULL,NULL,NULL,NULL,NULL,NULL,NULL,NULL,NULL,NULL),
-  (5,'ORDER','QTY','数量',4,70,'数字','可编辑',NULL,NULL,NULL,'求和','{0:0.##}',NULL,NULL,NULL,'居右',NULL),
+  (5,'ORDER','QTY','数量',4,70,'数字','可编辑',NULL,NULL,NULL,'求和','{0} 吨',NULL,NULL,NULL,'居右',NULL),
   (6,'ORDER','PRICE','单价',5,70,'数字','可编辑',NULL,NULL,NULL,NULL,NULL,NULL,NULL,NULL,'居右',NULL),
-  (7,'ORDER','AMOUNT','金额',6,90,'数字','只读',NULL,NULL,NULL,'求和','合计 {0:0.00}','[数量]*[单价]','1',1,'居右',NULL),
+  (7,'ORDER','AMOUNT','金额',6,90,'数字','只读',NULL,NULL,NULL,'求和','合计 {0} 元','[数量]*[单价]','1',1,'居右',NULL),
   (8,'ORDER','LOAD_DATE','装货时间',7,140,'日期时间','可编辑',NULL,NULL,NULL,NULL,NULL,NULL,NULL,NULL,NULL,NULL);
 -- Amounts over 2000 are shown bold in red on yellow.
 INSERT INTO GRID_COLOR VALUES (7,'','大于','2000',-256,-65536,'1',1);
