@@ -37,6 +37,9 @@ Namespace DevExpress.XtraEditors
             AddHandler fProperties.PropertiesChanged, AddressOf OnPropertiesChanged
             Inner = CreateInner()
             Inner.Dock = DockStyle.Fill
+            ' The editor is the tab stop; its inner control is not, so moving to the next control
+            ' leaves the editor instead of stepping into it.
+            Inner.TabStop = False
             Controls.Add(Inner)
             AddHandler Inner.KeyDown, AddressOf InnerKeyDown
             AddHandler Inner.KeyPress, Sub(s, e) OnKeyPress(e)

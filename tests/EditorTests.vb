@@ -1,0 +1,118 @@
+Imports System.Reflection
+Imports DevExpress.XtraEditors
+Imports DevExpress.XtraEditors.Controls
+Imports TMS.GUI.Control
+Imports Xunit
+
+''' <summary>
+''' Job 2: the editors in the house style.
+''' </summary>
+Public Class EditorTests
+
+    ''' <summary>
+    ''' Delivers a key as it reaches the control (SendKeys does nothing here).
+    ''' </summary>
+    Private Shared Sub KeyDown(ByVal c As Control, ByVal key As Keys)
+        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {New KeyEventArgs(key)})
+    End Sub
+
+    Private Shared Sub KeyPress(ByVal c As Control, ByVal ch As Char)
+        GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {New KeyPressEventArgs(ch)})
+    End Sub
+
+    <Fact>
+    Public Sub EditorsOnAShownForm_TakeTheHouseLook_AndEnterMovesOn()
+        Dim edits As BaseEdit() = {New CTextEdit, New CButtonEdit, New CComboBoxEdit, New CDateEdit, New CDateTimeEdit,
+                                   New CLookupEdit, New CMRUEdit, New CMemoEdit, New CPopupEdit, New CImageComboBoxEdit}
+        Dim label As New CLabel
+        label.AutoSize = True
+        Using f As New Form
+            f.Controls.AddRange(edits)
+            f.Controls.Add(label)
+            f.Controls.AddRange(New Control() {New CCheckEdit, New CPictureEdit})
+            f.Show()
+            For Each e As BaseEdit In edits
+                Dim name As String = e.GetType().Name
+                Assert.True(e.EnterMoveNextControl OrElse TypeOf e Is CMemoEdit, name)
+                Assert.Equal(BorderStyles.Flat, e.Properties.BorderStyle)
+                Assert.Equal(Color.FromArgb(17, 17, 17), e.ForeColor)
+                Assert.Equal(Color.FromArgb(255, 246, 122), e.Properties.AppearanceFocused.BackColor)
+            Next
+            Assert.True(FindAll(Of CCheckEdit)(f)(0).EnterMoveNextControl)
+            Assert.Equal(PictureSizeMode.Stretch, FindAll(Of CPictureEdit)(f)(0).Properties.SizeMode)
+            Assert.Equal(New Size(90, 21), label.Size)
+            Assert.Equal(BorderStyle.FixedSingle, label.BorderStyle)
+            Assert.Equal(ContentAlignment.MiddleCenter, label.TextAlign)
+
+            f.Activate()
+            edits(0).Focus()
+            KeyDown(FindAll(Of TextBox)(edits(0))(0), Keys.Enter)
+            Assert.True(edits(1).ContainsFocus)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Backspace_ClearsTextAndLookupEditorsToDBNull_UnlessReadOnly()
+        Dim text As New CTextEdit, lookup As New CLookupEdit
+        text.Text = "A"
+        KeyDown(text, Keys.Back)
+        Assert.Equal(DBNull.Value, text.EditValue)
+        text.Text = "AB"
+        KeyDown(text, Keys.Back)
+        Assert.Equal("AB", text.EditValue)
+        lookup.EditValue = "王五"
+        KeyDown(lookup, Keys.Back)
+        Assert.Equal(DBNull.Value, lookup.EditValue)
+
+        text.Text = "A"
+        text.Properties.ReadOnly = True
+        KeyDown(text, Keys.Back)
+        Assert.Equal("A", text.EditValue)
+        lookup.EditValue = "王五"
+        lookup.Properties.ReadOnly = True
+        KeyDown(lookup, Keys.Back)
+        Assert.Equal("王五", lookup.EditValue)
+    End Sub
+
+    <Fact>
+    Public Sub Period_ClearsAComboBoxToDBNull_OnlyWhileTheUserMayType()
+        Dim combo As New CComboBoxEdit
+        combo.EditValue = "钢材"
+        KeyPress(combo, "."c)
+        Assert.Equal(DBNull.Value, combo.EditValue)
+
+        combo.EditValue = "钢材"
+        combo.Properties.TextEditStyle = TextEditStyles.DisableTextEditor
+        KeyPress(combo, "."c)
+        Assert.Equal("钢材", combo.EditValue)
+
+        combo.Properties.TextEditStyle = TextEditStyles.Standard
+        combo.Properties.ReadOnly = True
+        KeyPress(combo, "."c)
+        Assert.Equal("钢材", combo.EditValue)
+    End Sub
+
+    <Fact>
+    Public Sub ReadOnly_HidesTheFirstButton_AndShowsItAgain()
+        For Each e As ButtonEdit In {New CButtonEdit, New CComboBoxEdit, New CDateEdit, New CDateTimeEdit, New CMRUEdit}
+            e.Properties.ReadOnly = True
+            Assert.False(e.Properties.Buttons(0).Visible, e.GetType().Name)
+            e.Properties.ReadOnly = False
+            Assert.True(e.Properties.Buttons(0).Visible, e.GetType().Name)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub DateEditors_ShowTheirFormats()
+        Dim d As New CDateEdit, dt As New CDateTimeEdit
+        Using f As New Form
+            f.Controls.AddRange(New Control() {d, dt})
+            f.Show()
+            d.EditValue = New DateTime(2026, 12, 1, 8, 5, 9)
+            dt.EditValue = New DateTime(2026, 12, 1, 18, 5, 9)
+            Assert.Equal("2026-12-01", d.Text)
+            Assert.Equal("2026-12-01 18:05", dt.Text)
+        End Using
+    End Sub
+
+End Class
