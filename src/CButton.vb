@@ -2,8 +2,8 @@ Imports System.ComponentModel
 Imports TMS.Model
 
 ''' <summary>
-''' Base styled button. Read-only users get it disabled. Its colour comes from ButtonColor, which is
-''' kept so it can be restored after the button is re-enabled.
+''' Base styled button. Its colour comes from ButtonColor, which is kept so it can be restored
+''' after the button is re-enabled. The buttons that change data disable themselves for read-only users.
 ''' </summary>
 Public Class CButton
 
@@ -14,10 +14,6 @@ Public Class CButton
         InitializeComponent()
 
         '在 InitializeComponent() 调用之后添加任何初始化。
-        If UserInfo.isReadonly Then
-            Me.Enabled = False
-        End If
-
         ButtonColor = buttonColor.白色
 
     End Sub

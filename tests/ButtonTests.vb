@@ -1,4 +1,5 @@
 Imports TMS.GUI.Control
+Imports TMS.Model
 Imports Xunit
 
 ''' <summary>
@@ -61,6 +62,32 @@ Public Class ButtonTests
             b.Enabled = True
             Assert.Equal(Color.FromArgb(31, 159, 255), b.Appearance.BackColor)
         Next
+    End Sub
+
+    <Fact>
+    Public Sub ReadOnlyUser_GetsChangingButtonsDisabled_AndTheOthersEnabled()
+        NewDatabase()
+        UserInfo.isReadonly = True
+        Try
+            Dim disabled As Control() = {New CAddButton, New CApproveButton, New CDeleteButton, New CReplyButton,
+                                         New CRevokeButton, New CSaveButton, New CSendButton}
+            Dim enabled As Control() = {New CRefreshButton, New CSearchButton, New CPrintButton, New CResetButton,
+                                        New CCloseButton, New CConfirmButton, New CCancelButton, New CEditButton}
+            Using f As New Form
+                f.Controls.AddRange(disabled)
+                f.Controls.AddRange(enabled)
+                f.Show()
+                For Each b As CButton In disabled
+                    Assert.False(b.Enabled, b.GetType().Name)
+                    Assert.Equal(Grey, b.Appearance.BackColor)
+                Next
+                For Each b As CButton In enabled
+                    Assert.True(b.Enabled, b.GetType().Name)
+                Next
+            End Using
+        Finally
+            UserInfo.isReadonly = False
+        End Try
     End Sub
 
 End Class
