@@ -1584,7 +1584,7 @@ Public Class CGridControl
                 Dim cell As DevExpress.XtraGrid.Views.Base.GridCell = dcs(0)
                 Dim row As Integer = 0
                 For Each item As String In Clipboard.GetText().Trim().Split(vbNewLine)
-                    If getCellEditable(DirectCast(MainView, GridView).GetDataRow(cell.RowHandle + row), cell) Then
+                    If getCellEditable(DirectCast(MainView, GridView).GetDataRow(cell.RowHandle + row), New DevExpress.XtraGrid.Views.Base.GridCell(cell.RowHandle + row, cell.Column)) Then
                         DirectCast(MainView, GridView).SetRowCellValue(cell.RowHandle + row, cell.Column.FieldName, item.Trim())
                     End If
                     row = row + 1
@@ -1751,7 +1751,7 @@ Public Class CGridControl
             Next
         End If
         If ZD_B_OWN AndAlso ZD_CREATE_BY_CODE <> "" Then
-            If row(ZD_CREATE_BY_CODE) = UserInfo.userName Then
+            If row(ZD_CREATE_BY_CODE).ToString() = UserInfo.userName Then
                 Return True
             Else
                 Return False

@@ -43,6 +43,9 @@ Public Class GridEditTests
         grid.ZD_CREATE_BY_CODE = "CREATE_BY"
         Assert.False(CanEdit(grid, 1, "PRICE"))
         Assert.True(CanEdit(grid, 0, "PRICE"))
+        ' A row without its creator is nobody's own row.
+        Row(grid, 1)("CREATE_BY") = DBNull.Value
+        Assert.False(CanEdit(grid, 1, "PRICE"))
         ' An admin edits every row, but not approved ones.
         grid.ZD_ADMIN_USER = "u9/u1"
         Assert.True(CanEdit(grid, 1, "PRICE"))
@@ -100,6 +103,10 @@ Public Class GridEditTests
         SelectCells(grid, 0, "PRICE")
         PressKey(grid, Keys.Control Or Keys.V)
         Assert.Equal({7D, 8D}, {Row(grid, 0)("PRICE"), Row(grid, 1)("PRICE")})
+        ' Each line's own row decides its lock: QTY is locked on the approved row 1.
+        SelectCells(grid, 0, "QTY")
+        PressKey(grid, Keys.Control Or Keys.V)
+        Assert.Equal({7D, 4D}, {Row(grid, 0)("QTY"), Row(grid, 1)("QTY")})
     End Sub
 
     <Fact>
