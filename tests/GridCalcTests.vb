@@ -55,7 +55,7 @@ Public Class GridCalcTests
         Dim grid As CGridControl = GridWithZeroAmounts()
         Dim boxes As New List(Of String)
         SelectCells(grid, 1, "CARGO")
-        WhenShown(Of frmAutoCalcQuest)(Sub(f)
+        OnNextForm(Of frmAutoCalcQuest)(Sub(f)
                                             boxes.AddRange(FindAll(Of CheckBox)(Find(Of FlowLayoutPanel)(f, "FlowLayoutPanel1")).Where(Function(c) c.Checked).Select(Function(c) c.Text))
                                             Press(f, "确定")
                                         End Sub)
@@ -67,7 +67,7 @@ Public Class GridCalcTests
         Row(grid, 1)("AMOUNT") = 0
         grid.b_ZD = True
         grid.ZD_APPROVE_FIELD = "APPROVED"
-        WhenShown(Of frmAutoCalcQuest)(Sub(f)
+        OnNextForm(Of frmAutoCalcQuest)(Sub(f)
                                             Find(Of CCheckEdit)(f, "chkAll").Checked = True
                                             Press(f, "确定")
                                         End Sub)
@@ -85,11 +85,11 @@ Public Class GridCalcTests
         Dim answer As Action(Of frmCalcTest) = Nothing
         answer = Sub(t)
                      sqls.Add(Find(Of Control)(t, "edtSql").Text)
-                     WhenShown(answer)
+                     OnNextForm(answer)
                      Press(t, "关闭")
                  End Sub
-        WhenShown(answer)
-        WhenShown(Of frmAutoCalcQuest)(Sub(f)
+        OnNextForm(answer)
+        OnNextForm(Of frmAutoCalcQuest)(Sub(f)
                                             Find(Of CCheckEdit)(f, "chkTest").Checked = True
                                             Press(f, "确定")
                                         End Sub)
@@ -149,13 +149,13 @@ Public Class GridCalcTests
         Dim grid As CGridControl = ShowGrid()
         SelectCells(grid, 0, "CARGO")
         Dim choices As New List(Of String)
-        WhenShown(Of frmMutiInput)(Sub(f)
+        OnNextForm(Of frmMutiInput)(Sub(f)
                                         Dim radios As List(Of RadioButton) = FindAll(Of RadioButton)(f)
                                         choices.AddRange(radios.Select(Function(b) b.Text))
                                         radios.First(Function(b) b.Text = "单价").Checked = True
                                         Press(f, "确定")
                                     End Sub)
-        WhenShown(Of DialogText)(Sub(f)
+        OnNextForm(Of DialogText)(Sub(f)
                                       Find(Of CTextEdit)(f, "CTextEdit1").Text = "8"
                                       Press(f, "确定")
                                   End Sub)
@@ -171,7 +171,7 @@ Public Class GridCalcTests
         Exec("UPDATE GRID_CAR SET DATA_TYPE='日期' WHERE COL_FIELD='LOAD_DATE'")
         Dim grid As CGridControl = ShowGrid()
         Dim pick = Sub(caption As String, all As Boolean)
-                       WhenShown(Of frmMutiInput)(Sub(f)
+                       OnNextForm(Of frmMutiInput)(Sub(f)
                                                        FindAll(Of RadioButton)(f).First(Function(b) b.Text = caption).Checked = True
                                                        If all Then Find(Of CCheckEdit)(f, "chkAll").Checked = True
                                                        Press(f, "确定")
@@ -179,7 +179,7 @@ Public Class GridCalcTests
                    End Sub
         Dim listed As New List(Of String)
         pick("货物", True)
-        WhenShown(Of DialogDrop)(Sub(f)
+        OnNextForm(Of DialogDrop)(Sub(f)
                                       Dim cb As CComboBoxEdit = Find(Of CComboBoxEdit)(f, "edtComboBox")
                                       listed.AddRange(cb.Properties.Items.Cast(Of Object)().Select(Function(o) o.ToString()))
                                       cb.EditValue = "煤炭"
@@ -190,7 +190,7 @@ Public Class GridCalcTests
         Assert.Equal({"煤炭", "煤炭"}, {Row(grid, 0)("CARGO"), Row(grid, 1)("CARGO")})
         SelectCells(grid, 1, "CARGO")
         pick("装货时间", False)
-        WhenShown(Of DialogDate)(Sub(f)
+        OnNextForm(Of DialogDate)(Sub(f)
                                       Find(Of CDateEdit)(f, "CDateEdit1").EditValue = New DateTime(2027, 1, 5)
                                       Press(f, "确定")
                                   End Sub)

@@ -134,11 +134,6 @@ Friend Module GridKit
         tm.Start()
     End Sub
 
-    ''' <summary>Runs the action on the next shown form of type T (a dialog the grid opens).</summary>
-    Public Sub WhenShown(Of T As Form)(ByVal action As Action(Of T))
-        OnNext(Function(f) TypeOf f Is T, Sub(f) action(DirectCast(f, T)))
-    End Sub
-
     ''' <summary>Answers the next message box with the button; its text is added to the list.</summary>
     Public Function AnswerBox(Optional ByVal button As String = "OK") As List(Of String)
         Dim texts As New List(Of String)

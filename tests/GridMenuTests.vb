@@ -16,7 +16,7 @@ Public Class GridMenuTests
     End Function
 
     Private Shared Sub EnterText(ByVal text As String)
-        WhenShown(Of DialogText)(Sub(f)
+        OnNextForm(Of DialogText)(Sub(f)
                                      Find(Of CTextEdit)(f, "CTextEdit1").Text = text
                                      Press(f, "确定")
                                  End Sub)
@@ -58,7 +58,7 @@ Public Class GridMenuTests
         Assert.True(IO.File.Exists(LayoutDir & UserInfo.userName & "_宽表_ORDER.xml"))
         DgvCol(grid, "PRICE").Width = 70
         Dim listed As New List(Of String)
-        WhenShown(Of frmSelectLayout)(Sub(f)
+        OnNextForm(Of frmSelectLayout)(Sub(f)
                                           Dim lb As ListBoxControl = Find(Of ListBoxControl)(f, "lbcList")
                                           listed.AddRange(lb.Items.Cast(Of Object)().Select(Function(o) o.ToString()))
                                           lb.SelectedIndex = 0
@@ -69,7 +69,7 @@ Public Class GridMenuTests
         Assert.Equal(150, PriceWidth(grid))
         ' The name box offers the current layout's name; an empty name saves nothing.
         Dim offered As String = Nothing
-        WhenShown(Of DialogText)(Sub(f)
+        OnNextForm(Of DialogText)(Sub(f)
                                      offered = Find(Of CTextEdit)(f, "CTextEdit1").Text
                                      Find(Of CTextEdit)(f, "CTextEdit1").Text = " "
                                      Press(f, "确定")
@@ -126,7 +126,7 @@ Public Class GridMenuTests
         Dim grid As CGridControl = ShowGrid()
         FocusCell(grid, 0, "CARGO")
         Dim pick = Sub(c As Color, button As String)
-                       WhenShown(Of frmColor)(Sub(f)
+                       OnNextForm(Of frmColor)(Sub(f)
                                                   Find(Of ColorEdit)(f, "edtColor").Color = c
                                                   Press(f, button)
                                               End Sub)

@@ -50,19 +50,7 @@ Friend Module TestSupport
     ''' timer, so the test can pass through ShowDialog and MessageBox.Show.
     ''' </summary>
     Public Sub OnNextForm(Of T As Form)(ByVal action As Action(Of T))
-        Dim tm As New Timer
-        tm.Interval = 50
-        AddHandler tm.Tick, Sub(s, e)
-                                For Each f As Form In Application.OpenForms
-                                    If TypeOf f Is T AndAlso f.Visible Then
-                                        tm.Stop()
-                                        tm.Dispose()
-                                        action(DirectCast(f, T))
-                                        Return
-                                    End If
-                                Next
-                            End Sub
-        tm.Start()
+        OnNext(Function(f) TypeOf f Is T, Sub(f) action(DirectCast(f, T)))
     End Sub
 
     ''' <summary>
