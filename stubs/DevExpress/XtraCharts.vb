@@ -468,7 +468,8 @@ Namespace DevExpress.XtraCharts
         Public Property SideMarginsEnabled As Boolean
     End Class
 
-    Public MustInherit Class SeriesLabelBase
+    ''' <summary>A part the designer initializes; it keeps nothing to draw.</summary>
+    Public MustInherit Class ChartElement
         Implements ISupportInitialize
 
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
@@ -476,6 +477,10 @@ Namespace DevExpress.XtraCharts
 
         Public Sub EndInit() Implements ISupportInitialize.EndInit
         End Sub
+    End Class
+
+    Public MustInherit Class SeriesLabelBase
+        Inherits ChartElement
     End Class
 
     Public Class SideBySideBarSeriesLabel
@@ -489,13 +494,7 @@ Namespace DevExpress.XtraCharts
     End Class
 
     Public MustInherit Class SeriesViewBase
-        Implements ISupportInitialize
-
-        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
-        End Sub
-
-        Public Sub EndInit() Implements ISupportInitialize.EndInit
-        End Sub
+        Inherits ChartElement
     End Class
 
     Public Class SideBySideStackedBarSeriesView
