@@ -29,6 +29,7 @@ Public Class CComboBoxEdit
             If e.KeyChar = "."c Then
                 ' DBNull rather than Nothing, so the edit value becomes a database null.
                 Me.EditValue = DBNull.Value '清null
+                e.Handled = True
             End If
         End If
     End Sub

@@ -285,13 +285,12 @@ Public Class CGridControl
 
                         ExportToXlsx(d.FileName)
                     End If
+
+                Finally
                     grdView.OptionsSelection.EnableAppearanceFocusedCell = True
                     grdView.OptionsSelection.EnableAppearanceFocusedRow = True
                     grdView.OptionsView.EnableAppearanceOddRow = True
                     grdView.OptionsSelection.EnableAppearanceHideSelection = True
-
-                Catch ex As Exception
-                Finally
                     AddHandler grdView.MouseMove, AddressOf onMouseMove2
                     AddHandler grdView.RowStyle, AddressOf OnRowStyle2
                 End Try
@@ -590,6 +589,7 @@ Public Class CGridControl
         frm.Show()
         frm.Hide()
         hs = New Hashtable
+        b_has = False
         Dim fieldList As New ArrayList()
         For Each c As System.Windows.Forms.Control In frm.FlowLayoutPanel1.Controls
             If TypeOf c Is CheckBox Then
@@ -724,6 +724,7 @@ Public Class CGridControl
         Dim frm As New frmAutoCalcQuest(BizType)
         If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
             hs = New Hashtable
+            b_has = False
             Dim fieldList As New ArrayList
             For Each c As System.Windows.Forms.Control In frm.FlowLayoutPanel1.Controls
                 If TypeOf c Is CheckBox Then
@@ -832,6 +833,7 @@ Public Class CGridControl
 
     End Sub
     Dim hs As Hashtable
+    Dim b_has As Boolean = False
 
     Private Function b_InArray(ByVal colField As String, ByVal fieldList As ArrayList) As Boolean
         For Each item As String In fieldList
@@ -844,7 +846,6 @@ Public Class CGridControl
     Private Sub AutoCalc2(ByVal row As DataRow, ByVal fieldList As ArrayList, Optional ByVal b_test As Boolean = False)
         Dim dv As DataView = New DataView(MathDt)
         dv.Sort = "MATH_SEQ"
-        Dim b_has As Boolean = False
 
         For Each dr As DataRow In dv.ToTable().Rows
             If b_InArray(dr("COL_FIELD").ToString(), fieldList) Then
@@ -1885,7 +1886,7 @@ Public Class CGridControl
                             If item <> dr.Item(colName).ToString() Then
 
                             Else
-                                Exit Sub
+                                Exit Try
                             End If
                         Next
                         e.Appearance.BackColor = Color.FromArgb(Val(dr1.Item("BK_COLOR").ToString()))
@@ -1893,6 +1894,7 @@ Public Class CGridControl
                         If dr1.Item("B_BOLD").ToString() = "1" Then
                             e.Appearance.Font = New Font(e.Appearance.Font.FontFamily, e.Appearance.Font.Size, FontStyle.Bold, GraphicsUnit.Point, CType(0, Byte))
                         End If
+                        Exit Sub
                     Catch ex As Exception
 
                     End Try

@@ -11,6 +11,6 @@ Public Enum buttonColor
     灰色
     橙色
     紫色
-    水绿
     红色
+    水绿 = 绿色
 End Enum

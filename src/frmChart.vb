@@ -91,6 +91,9 @@ Public Class frmChart
         ' Group columns are the selected rows whose type is 分组 or still empty. This count must
         ' match the loop below, or StrArr is indexed past its end.
         Dim N As Integer = CInt(dtConfig.Compute("COUNT(B_SEL)", "B_SEL = 1 AND (FTYPE='分组' or FTYPE ='')"))
+        If N = 0 Then
+            Exit Sub
+        End If
         Dim StrArr(N - 1) As String
         Dim ii As Integer = 0
         For Each row As DataRow In dtConfig.Rows

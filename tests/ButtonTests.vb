@@ -31,6 +31,11 @@ Public Class ButtonTests
             Assert.Equal(Color.FromArgb(68, 68, 68), buttons(3).Appearance.BackColor)
             Assert.Equal(Color.FromArgb(68, 68, 68), buttons(5).Appearance.BackColor)
             Assert.Equal(Color.White, buttons(1).Appearance.BackColor)
+            ' Save keeps its aqua green 水绿, also after a disable and re-enable.
+            Assert.Equal(Color.FromArgb(22, 186, 170), buttons(12).Appearance.BackColor)
+            buttons(12).Enabled = False
+            buttons(12).Enabled = True
+            Assert.Equal(Color.FromArgb(22, 186, 170), buttons(12).Appearance.BackColor)
             Assert.All(buttons, Sub(b) Assert.Equal(Cursors.Hand, b.Cursor))
             Assert.Equal(Cursors.Hand, drop.Cursor)
             Assert.Equal(DevExpress.XtraEditors.Controls.BorderStyles.HotFlat, drop.BorderStyle)

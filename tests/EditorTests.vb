@@ -78,8 +78,12 @@ Public Class EditorTests
     Public Sub Period_ClearsAComboBoxToDBNull_OnlyWhileTheUserMayType()
         Dim combo As New CComboBoxEdit
         combo.EditValue = "钢材"
-        KeyPress(combo, "."c)
+        ' Typed into the box: the "." clears it and is not typed after.
+        Dim box As TextBox = FindAll(Of TextBox)(combo)(0)
+        Dim m As Message = Message.Create(box.Handle, &H102, New IntPtr(AscW("."c)), IntPtr.Zero)
+        GetType(TextBox).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(box, {m})
         Assert.Equal(DBNull.Value, combo.EditValue)
+        Assert.Equal("", box.Text)
 
         combo.EditValue = "钢材"
         combo.Properties.TextEditStyle = TextEditStyles.DisableTextEditor

@@ -76,17 +76,19 @@ Public Class GridCalcTests
     End Sub
 
     <Fact>
-    Public Sub DoCalc_TestModeShowsEachRowsSqlBeforeItRuns()
+    Public Sub DoCalc_TestModeShowsEachRowsSqlBeforeItRuns_UntilStopped()
         NewDatabase()
+        Exec("INSERT INTO T_ORDER (ORDER_ID, BILL_NO) VALUES (3,'B003')")
         Exec("UPDATE GRID_CAR SET CALC_SQL='SELECT ''[BILL_NO]'' || ''x''' WHERE COL_FIELD='APPROVED'")
         Dim grid As CGridControl = ShowGrid()
-        SelectCells(grid, 0, "CARGO", 1, "CARGO")
+        SelectCells(grid, 0, "CARGO", 1, "CARGO", 2, "CARGO")
         Dim sqls As New List(Of String)
         Dim answer As Action(Of frmCalcTest) = Nothing
+        ' 关闭 goes on to the next row's window; 中断调试 opens no further window.
         answer = Sub(t)
                      sqls.Add(Find(Of Control)(t, "edtSql").Text)
                      OnNextForm(answer)
-                     Press(t, "关闭")
+                     Press(t, If(sqls.Count = 1, "关闭", "中断调试"))
                  End Sub
         OnNextForm(answer)
         OnNextForm(Of frmAutoCalcQuest)(Sub(f)
@@ -95,7 +97,7 @@ Public Class GridCalcTests
                                         End Sub)
         ClickMenu(grid, "快捷计算")
         Assert.Equal({"SELECT 'B001' || 'x'", "SELECT 'B002' || 'x'"}, sqls)
-        Assert.Equal({"B001x", "B002x"}, {Row(grid, 0)("APPROVED"), Row(grid, 1)("APPROVED")})
+        Assert.Equal({"B001x", "B002x", "B003x"}, {Row(grid, 0)("APPROVED"), Row(grid, 1)("APPROVED"), Row(grid, 2)("APPROVED")})
     End Sub
 
     <Fact>

@@ -146,6 +146,23 @@ Public Class GridConfigTests
         Assert.NotEqual(Color.Red.ToArgb(), Look(grid, 0, "AMOUNT").BackColor.ToArgb())
     End Sub
 
+    ''' <summary>
+    ''' 不在范围内 paints a value outside its list and stops; a value in the list goes on to the
+    ''' column's next rules.
+    ''' </summary>
+    <Fact>
+    Public Sub ColourRule_NotInList_PaintsAndStops_OrLeavesTheValueToTheNextRules()
+        NewDatabase()
+        Exec("UPDATE T_ORDER SET APPROVED = CASE ORDER_ID WHEN 1 THEN '运输中' ELSE '已完成' END")
+        Exec("INSERT INTO T_ORDER (ORDER_ID, BILL_NO, APPROVED) VALUES (3,'B003','待发车'),(4,'B004','已取消')")
+        Dim colours As Color() = {Color.Orange, Color.Green, Color.Cyan}
+        Exec(String.Format("INSERT INTO GRID_COLOR VALUES (8,'','不在范围内','已完成,已取消',{0},-1,'0',1),(8,'','等于','已完成',{1},-1,'0',2),
+              (8,'','不为空','',{2},-1,'0',3)", colours(0).ToArgb(), colours(1).ToArgb(), colours(2).ToArgb()))
+        Dim grid As CGridControl = ShowGrid()
+        Dgv(grid).ClearSelection()
+        Assert.Equal({0, 1, 0, 2}.Select(Function(i) colours(i).ToArgb()), Enumerable.Range(0, 4).Select(Function(h) Look(grid, h, "APPROVED").BackColor.ToArgb()))
+    End Sub
+
     <Fact>
     Public Sub RowNumbers_ShowInTheRowIndicator()
         NewDatabase()

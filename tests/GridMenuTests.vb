@@ -156,8 +156,20 @@ Public Class GridMenuTests
         Assert.Equal(FilterPopupMode.DateAlt, View(grid).Columns("LOAD_DATE").OptionsFilter.FilterPopupMode)
     End Sub
 
+    ''' <summary>Answers the next save dialog with the file and the filter (0 xlsx, 1 xls).</summary>
+    Private Shared Sub SaveAs(ByVal file As String, ByVal kind As Integer)
+        OnNext(Function(f) f.Text = "Save As",
+               Sub(f)
+                   Dim boxes As List(Of ComboBox) = FindAll(Of ComboBox)(f).Where(Function(c) c.GetType() Is GetType(ComboBox)).ToList()
+                   Dim filter As ComboBox = boxes.First(Function(c) c.Items.Cast(Of Object)().Any(Function(i) i.ToString().StartsWith("Excel")))
+                   filter.SelectedIndex = kind
+                   boxes.First(Function(c) c IsNot filter).Text = file
+                   Press(f, "Save")
+               End Sub)
+    End Sub
+
     <Fact>
-    Public Sub ExportToExcel_WritesXlsxAndXlsWithTheShownRows()
+    Public Sub ExportToExcel_WritesXlsxAndXlsWithTheShownRows_OrSaysTheFileIsInUse()
         NewDatabase()
         Dim grid As CGridControl = ShowGrid()
         Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "tms-x" & Guid.NewGuid().ToString("N"))
@@ -165,13 +177,7 @@ Public Class GridMenuTests
         Try
             For Each kind As Integer In {0, 1}
                 Dim file As String = IO.Path.Combine(dir, "orders" & kind & If(kind = 0, ".xlsx", ".xls"))
-                OnNext(Function(f) f.Text = "Save As",
-                       Sub(f)
-                           Dim boxes As List(Of ComboBox) = FindAll(Of ComboBox)(f).Where(Function(c) c.GetType() Is GetType(ComboBox)).ToList()
-                           boxes.First(Function(c) c.Items.Count = 2).SelectedIndex = kind
-                           boxes.First(Function(c) c.Items.Count <> 2).Text = file
-                           Press(f, "Save")
-                       End Sub)
+                SaveAs(file, kind)
                 ClickMenu(grid, "导出为Excel")
                 Using book As IWorkbook = WorkbookFactory.Create(file)
                     Dim sheet As ISheet = book.GetSheetAt(0)
@@ -182,6 +188,22 @@ Public Class GridMenuTests
                     Assert.Equal(2, sheet.LastRowNum)
                 End Using
             Next
+
+            ' A file another program holds open: past the overwrite prompt, the export says so, and the
+            ' grid's look is back.
+            Dim busy As String = IO.Path.Combine(dir, "busy.xlsx")
+            Using IO.File.Create(busy)
+                Dim texts As List(Of String) = Nothing
+                OnNext(Function(f) f.GetType().Name = "MessageBoxForm",
+                       Sub(f)
+                           texts = AnswerBox()
+                           Press(f, "OK")
+                       End Sub)
+                SaveAs(busy, 0)
+                ClickMenu(grid, "导出为Excel")
+                Assert.Equal({"文件" & busy & "被其他程序占用，请关闭占用它的程序!"}, texts)
+            End Using
+            Assert.True(View(grid).OptionsView.EnableAppearanceOddRow)
         Finally
             IO.Directory.Delete(dir, True)
         End Try

@@ -89,7 +89,8 @@ Public Class PivotTests
 
     ''' <summary>
     ''' A ticked field left without a type groups too; groups join with "_"; an empty group value
-    ''' and a value with a quote are matched; with no aggregate left the list and chart are cleared.
+    ''' and a value with a quote are matched; with no aggregate left the list and chart are cleared;
+    ''' with a value field but no group the click ends without a throw.
     ''' </summary>
     <Fact>
     Public Sub PivotChart_GroupsByEveryTickedField_EmptyAndQuotedValues_ClearsWithoutAggregate()
@@ -108,6 +109,13 @@ Public Class PivotTests
             Dim chart As CChartControl = Find(Of CChartControl)(frm, "chartData")
             Assert.Null(Find(Of CGridControl)(frm, "grdList").DataSource)
             Assert.Null(chart.DataSource)
+            Assert.Empty(chart.Series.Cast(Of Series)())
+
+            ' Only a value field ticked, no group: the click ends without a throw.
+            Choose(frm, frm.dtConfig, "CARGO")
+            Choose(frm, frm.dtConfig, "DRIVER")
+            Choose(frm, frm.dtConfig, "QTY", "求和")
+            Find(Of CButton)(frm, "CButton1").PerformClick()
             Assert.Empty(chart.Series.Cast(Of Series)())
         Finally
             If frm IsNot Nothing Then frm.Close()
