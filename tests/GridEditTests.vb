@@ -59,6 +59,10 @@ Public Class GridEditTests
         Dim grid As CGridControl = ShowGrid()
         Assert.True(EditCell(grid, 0, "CARGO", ""))
         Assert.IsType(Of DBNull)(Row(grid, 0)("CARGO"))
+        ' A number cell too: the emptied cell leaves editing.
+        Assert.True(EditCell(grid, 0, "QTY", ""))
+        Assert.False(View(grid).IsEditing)
+        Assert.IsType(Of DBNull)(Row(grid, 0)("QTY"))
     End Sub
 
     <Fact>

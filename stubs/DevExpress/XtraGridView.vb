@@ -897,6 +897,12 @@ Namespace DevExpress.XtraGrid.Views.Grid
             If cb Is Nothing OrElse Not OnMono Then MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
             If cb IsNot Nothing Then cb.Setup(EditItem(), Convert.ToString(initialFormattedValue))
         End Sub
+
+        ' An emptied cell holds no value (Mono's cell would parse "" as the column's type).
+        Public Overrides Function ParseFormattedValue(ByVal formattedValue As Object, ByVal cellStyle As DataGridViewCellStyle, ByVal formattedValueTypeConverter As TypeConverter, ByVal valueTypeConverter As TypeConverter) As Object
+            If Convert.ToString(formattedValue) = "" Then Return DBNull.Value
+            Return MyBase.ParseFormattedValue(formattedValue, cellStyle, formattedValueTypeConverter, valueTypeConverter)
+        End Function
     End Class
 
     ' The combo box a cell edits with: DropDownList unless the settings let the user type (Standard
