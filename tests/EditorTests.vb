@@ -115,4 +115,25 @@ Public Class EditorTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub DateEditors_TakeOnlyAWholeTypedDate()
+        NewDatabase()
+        Using f As New CBaseForm
+            Dim d As New CDateEdit With {.Tag = "T_ORDER.LOAD_DATE"}, dt As New CDateTimeEdit
+            f.Controls.AddRange(New Control() {d, dt})
+            Dim ds As DataSet = TMS.GUI.LogixConnector.UIProxy.GetDataSet("T_ORDER", " AND ORDER_ID=1")
+            f.Show()
+            f.BindFields(f, ds)
+            ' Types the text a key at a time over the shown text.
+            Dim typeIn As Action(Of BaseEdit, String) = Sub(e, s) Enumerable.Range(1, s.Length).ToList().ForEach(Sub(n) FindAll(Of TextBox)(e)(0).Text = s.Substring(0, n))
+            typeIn(d, "2024-13-45")
+            Assert.Equal(New DateTime(2026, 12, 1, 8, 0, 0), d.EditValue)
+            Assert.Equal(New DateTime(2026, 12, 1, 8, 0, 0), ds.Tables(0).Rows(0)("LOAD_DATE"))
+            typeIn(d, "2024-03-05")
+            Assert.Equal(New DateTime(2024, 3, 5), ds.Tables(0).Rows(0)("LOAD_DATE"))
+            typeIn(dt, "2024-03-05 14:30")
+            Assert.Equal(New DateTime(2024, 3, 5, 14, 30, 0), dt.EditValue)
+        End Using
+    End Sub
+
 End Class

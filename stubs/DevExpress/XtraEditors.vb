@@ -393,8 +393,8 @@ Namespace DevExpress.XtraEditors
     End Class
 
     ''' <summary>
-    ''' A date typed or picked from the calendar is the value (Nothing while empty), shown in
-    ''' DisplayFormat.FormatString.
+    ''' A date picked from the calendar, or typed whole in DisplayFormat.FormatString, is the value
+    ''' (Nothing while empty), shown in that format.
     ''' </summary>
     Public Class DateEdit
         Inherits ButtonEdit
@@ -423,7 +423,7 @@ Namespace DevExpress.XtraEditors
             Dim d As DateTime
             If text.Trim() = "" Then
                 value = Nothing
-            ElseIf DateTime.TryParseExact(text, Properties.DisplayFormat.FormatString, Nothing, Globalization.DateTimeStyles.None, d) OrElse DateTime.TryParse(text, d) Then
+            ElseIf DateTime.TryParseExact(text, Properties.DisplayFormat.FormatString, Nothing, Globalization.DateTimeStyles.None, d) Then
                 value = d
             Else
                 Return False
