@@ -64,7 +64,13 @@ Public Class DialogTests
                                                       Assert.Equal("B001" & vbCrLf & "B002", edt.Text)
                                                       Press(f, "清空")
                                                       Assert.Equal("", edt.Text)
-                                                      edt.Text = vbCrLf & "B7" & vbCrLf & "B8" & vbCrLf
+                                                      ' A pasted list shows in the box at its designed size, every line in view.
+                                                      Dim box As TextBox = FindAll(Of TextBox)(edt)(0)
+                                                      Clipboard.SetText(vbCrLf & "B7" & vbCrLf & "B8" & vbCrLf)
+                                                      box.Paste()
+                                                      Assert.Equal(New Size(324, 242), box.Size)
+                                                      Dim inView As Func(Of Integer, Boolean) = Function(i) box.GetPositionFromCharIndex(i).Y >= 0 AndAlso box.GetPositionFromCharIndex(i).Y + box.Font.Height <= box.ClientSize.Height
+                                                      Assert.True(inView(0) AndAlso inView(box.Text.IndexOf("B8")))
                                                       Find(Of CCheckEdit)(f, "chkLike").Checked = True
                                                       Press(f, "确定")
                                                   End Sub))
@@ -165,6 +171,7 @@ Public Class DialogTests
             Assert.Equal(DialogResult.OK, Shown(t, Sub(f)
                                                       Dim sql As CMemoEdit = Find(Of CMemoEdit)(f, "edtSql")
                                                       Dim res As CTextEdit = Find(Of CTextEdit)(f, "edtRes")
+                                                      Assert.Equal(sql.ClientSize, FindAll(Of TextBox)(sql)(0).Size)
                                                       sql.Text = "SELECT SUM(QTY) FROM T_ORDER"
                                                       Press(f, "执行")
                                                       Assert.Equal("14", res.Text)

@@ -248,6 +248,9 @@ Namespace DevExpress.XtraEditors
             t.Multiline = True
             t.AcceptsReturn = True
             t.ScrollBars = ScrollBars.Vertical
+            ' Mono's text box takes back its first height when its window is made: it is laid out
+            ' again to fill the editor.
+            AddHandler t.Resize, Sub(s, e) If t.Height <> ClientSize.Height Then PerformLayout()
         End Sub
         Protected Overrides Function CreateRepositoryItem() As RepositoryItem
             Return New RepositoryItemMemoEdit
