@@ -191,4 +191,44 @@ Public Class PivotTests
             grid.FindForm().Close()
         End Try
     End Sub
+
+    ''' <summary>The heights of the bars the chart draws in the colour, left to right (below its legend).</summary>
+    Private Shared Function Bars(ByVal chart As Control, ByVal tint As Color) As List(Of Integer)
+        Dim heights As New List(Of Integer)
+        Using bmp As New Bitmap(chart.Width, chart.Height)
+            chart.DrawToBitmap(bmp, New Rectangle(Point.Empty, bmp.Size))
+            Dim before As Integer = 0
+            For x As Integer = 0 To bmp.Width - 1
+                Dim h As Integer = Enumerable.Range(20, bmp.Height - 20).Count(Function(y) bmp.GetPixel(x, y).ToArgb() = tint.ToArgb())
+                If h > 0 AndAlso before = 0 Then heights.Add(h)
+                before = h
+            Next
+        End Using
+        Return heights
+    End Function
+
+    ''' <summary>Twelve orders: QTY's largest sums and AMOUNT's come from different orders.</summary>
+    <Fact>
+    Public Sub PivotChart_TopTen_KeepsEachSeriesOwnLargestValuesAndSumsTheRest()
+        Dim grid As CGridControl = ShowOrders(String.Concat(Enumerable.Range(4, 9).Select(Function(i) $",({i},'B{i:000}','钢材','王五',{23 - i},1,{i + 7},NULL,NULL,'张三')")))
+        Dim frm As frmChart = Nothing
+        Try
+            frm = OpenChart(grid)
+            Choose(frm, frm.dtConfig, "BILL_NO", "分组")
+            Choose(frm, frm.dtConfig, "QTY", "求和")
+            Choose(frm, frm.dtConfig, "AMOUNT", "求和")
+            Find(Of CButton)(frm, "CButton1").PerformClick()
+            Find(Of CCheckEdit)(frm, "chk10").Checked = True
+            Find(Of CCheckEdit)(frm, "chkSHowOthers").Checked = True
+            ' QTY in blue, AMOUNT in orange, measured against AMOUNT's largest, 50.
+            Dim chart As CChartControl = Find(Of CChartControl)(frm, "chartData")
+            Dim qty As List(Of Integer) = Bars(chart, Color.SteelBlue), amount As List(Of Integer) = Bars(chart, Color.DarkOrange)
+            Dim unit As Double = amount.Max() / 50
+            Assert.Equal({20, 19, 18, 17, 16, 15, 14, 13, 12, 11, 14}, qty.Select(Function(h) CInt(Math.Round(h / unit))))
+            Assert.Equal({50, 20, 19, 18, 17, 16, 15, 14, 13, 12, 21}, amount.Select(Function(h) CInt(Math.Round(h / unit))))
+        Finally
+            If frm IsNot Nothing Then frm.Close()
+            grid.FindForm().Close()
+        End Try
+    End Sub
 End Class

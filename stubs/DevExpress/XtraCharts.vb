@@ -313,6 +313,7 @@ Namespace DevExpress.XtraCharts
             Next
             Dim keep As Integer = Math.Max(0, _topNOptions.Count)
             If _topNOptions.Enabled AndAlso points.Count > keep Then
+                points = points.OrderByDescending(Function(p) p.Value).ToList()
                 Dim others As Decimal = 0
                 For i As Integer = keep To points.Count - 1
                     others += points(i).Value
@@ -349,7 +350,7 @@ Namespace DevExpress.XtraCharts
         Public Property Format As NumericFormat
     End Class
 
-    ''' <summary>When Enabled, only the first Count points are drawn, plus OthersArgument holding the rest when ShowOthers.</summary>
+    ''' <summary>When Enabled, only the Count largest points are drawn, largest first, plus OthersArgument holding the rest when ShowOthers.</summary>
     Public Class TopNOptions
         Private ReadOnly _series As Series
         Private _enabled As Boolean
