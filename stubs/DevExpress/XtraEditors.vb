@@ -248,6 +248,9 @@ Namespace DevExpress.XtraEditors
             t.Multiline = True
             t.AcceptsReturn = True
             t.ScrollBars = ScrollBars.Vertical
+            ' Mono's text box takes back its first height when its window is made: it is laid out
+            ' again to fill the editor.
+            AddHandler t.Resize, Sub(s, e) If t.Height <> ClientSize.Height Then PerformLayout()
         End Sub
         Protected Overrides Function CreateRepositoryItem() As RepositoryItem
             Return New RepositoryItemMemoEdit
@@ -393,8 +396,8 @@ Namespace DevExpress.XtraEditors
     End Class
 
     ''' <summary>
-    ''' A date typed or picked from the calendar is the value (Nothing while empty), shown in
-    ''' DisplayFormat.FormatString.
+    ''' A date picked from the calendar, or typed whole in DisplayFormat.FormatString, is the value
+    ''' (Nothing while empty), shown in that format.
     ''' </summary>
     Public Class DateEdit
         Inherits ButtonEdit
@@ -423,7 +426,7 @@ Namespace DevExpress.XtraEditors
             Dim d As DateTime
             If text.Trim() = "" Then
                 value = Nothing
-            ElseIf DateTime.TryParseExact(text, Properties.DisplayFormat.FormatString, Nothing, Globalization.DateTimeStyles.None, d) OrElse DateTime.TryParse(text, d) Then
+            ElseIf DateTime.TryParseExact(text, Properties.DisplayFormat.FormatString, Nothing, Globalization.DateTimeStyles.None, d) Then
                 value = d
             Else
                 Return False
