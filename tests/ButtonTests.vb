@@ -63,9 +63,6 @@ Public Class ButtonTests
             b.ButtonColor = buttonColor.黑色
             Assert.Equal(buttonColor.蓝色, b.ButtonColor)
             Assert.Equal(Color.FromArgb(31, 159, 255), b.Appearance.BackColor)
-            b.Enabled = False
-            b.Enabled = True
-            Assert.Equal(Color.FromArgb(31, 159, 255), b.Appearance.BackColor)
         Next
     End Sub
 

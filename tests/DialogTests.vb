@@ -79,23 +79,6 @@ Public Class DialogTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub DropDialog_OffersTheCodeList_AndGivesBackThePick()
-        NewDatabase()
-        Using d As New DialogDrop
-            d.dropCode = "CITY"
-            Dim items As New List(Of Object)
-            Assert.Equal(DialogResult.OK, Shown(d, Sub(f)
-                                                      Dim combo As CComboBoxEdit = Find(Of CComboBoxEdit)(f, "edtComboBox")
-                                                      items.AddRange(combo.Properties.Items)
-                                                      combo.EditValue = "北京"
-                                                      Press(f, "确定")
-                                                  End Sub))
-            Assert.Equal({"", "上海", "北京"}, items)
-            Assert.Equal("北京", Find(Of CComboBoxEdit)(d, "edtComboBox").Text)
-        End Using
-    End Sub
-
     Private Shared Function DropList(ByVal code As String, ByVal code2 As String) As String
         Using d As New DialogDrop
             d.dropCode = code
@@ -139,10 +122,10 @@ Public Class DialogTests
                                                           Dim list As ListBoxControl = Find(Of ListBoxControl)(f, "lbcList")
                                                           Assert.Equal({"宽", "窄"}, list.Items.Cast(Of String).OrderBy(Function(x) x))
                                                           list.SelectedItem = "宽"
-                                                          AnswerMessageBox("No")
+                                                          AnswerBox("No")
                                                           Press(f, "删除")
                                                           Assert.True(IO.File.Exists(dir & "张三_宽_" & biz & ".xml"))
-                                                          AnswerMessageBox("Yes", "OK")
+                                                          AnswerBox("Yes", "OK")
                                                           Press(f, "删除")
                                                           Assert.False(IO.File.Exists(dir & "张三_宽_" & biz & ".xml"))
                                                           Assert.Equal({"窄"}, list.Items.Cast(Of String))

@@ -9,13 +9,6 @@ Imports Xunit
 ''' </summary>
 Public Class EditorTests
 
-    ''' <summary>
-    ''' Delivers a key as it reaches the control (SendKeys does nothing here).
-    ''' </summary>
-    Private Shared Sub KeyDown(ByVal c As Control, ByVal key As Keys)
-        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {New KeyEventArgs(key)})
-    End Sub
-
     Private Shared Sub KeyPress(ByVal c As Control, ByVal ch As Char)
         GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {New KeyPressEventArgs(ch)})
     End Sub
@@ -46,7 +39,7 @@ Public Class EditorTests
 
             f.Activate()
             edits(0).Focus()
-            KeyDown(FindAll(Of TextBox)(edits(0))(0), Keys.Enter)
+            PressKey(FindAll(Of TextBox)(edits(0))(0), Keys.Enter)
             Assert.True(edits(1).ContainsFocus)
         End Using
     End Sub
@@ -55,22 +48,22 @@ Public Class EditorTests
     Public Sub Backspace_ClearsTextAndLookupEditorsToDBNull_UnlessReadOnly()
         Dim text As New CTextEdit, lookup As New CLookupEdit
         text.Text = "A"
-        KeyDown(text, Keys.Back)
+        PressKey(text, Keys.Back)
         Assert.Equal(DBNull.Value, text.EditValue)
         text.Text = "AB"
-        KeyDown(text, Keys.Back)
+        PressKey(text, Keys.Back)
         Assert.Equal("AB", text.EditValue)
         lookup.EditValue = "王五"
-        KeyDown(lookup, Keys.Back)
+        PressKey(lookup, Keys.Back)
         Assert.Equal(DBNull.Value, lookup.EditValue)
 
         text.Text = "A"
         text.Properties.ReadOnly = True
-        KeyDown(text, Keys.Back)
+        PressKey(text, Keys.Back)
         Assert.Equal("A", text.EditValue)
         lookup.EditValue = "王五"
         lookup.Properties.ReadOnly = True
-        KeyDown(lookup, Keys.Back)
+        PressKey(lookup, Keys.Back)
         Assert.Equal("王五", lookup.EditValue)
     End Sub
 

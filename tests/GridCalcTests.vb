@@ -19,13 +19,6 @@ Public Class GridCalcTests
         Return ShowGrid()
     End Function
 
-    ''' <summary>The rows of the grid's SQL, as a host loads them.</summary>
-    Private Shared Function HostRows(ByVal grid As CGridControl) As DataTable
-        Dim dt As DataTable = TMS.GUI.LogixConnector.UIProxy.ExecuteQuery("CommonBiz", "GetDataBySql", grid.SQL).Tables(0)
-        dt.TableName = grid.BizTable
-        Return dt
-    End Function
-
     <Fact>
     Public Sub EditingQty_RecalculatesAmountAndMarksTheChangedColumns()
         NewDatabase()

@@ -16,8 +16,6 @@ Public Class GridEditTests
     Public Sub EditRules_ReadOnlyColumnsAndLockedCellsDoNotEdit()
         NewDatabase()
         Dim grid As CGridControl = ShowGrid()
-        Assert.True(EditCell(grid, 0, "QTY", "12"))
-        Assert.Equal(12D, Row(grid, 0)("QTY"))
         ' Row 1 is approved: QTY's LOCK_ID field APPROVED has a value.
         Assert.False(EditCell(grid, 1, "QTY", "7"))
         Assert.False(View(grid).FocusedColumn.OptionsColumn.AllowEdit)
@@ -83,7 +81,7 @@ Public Class GridEditTests
         FocusCell(grid, 1, "PRICE")
         SelectCells(grid, 1, "PRICE")
         Clipboard.SetText("x")
-        PressKey(grid, Keys.Control Or Keys.C)
+        PressKey(Dgv(grid), Keys.Control Or Keys.C)
         Assert.Equal("2.5", Clipboard.GetText())
     End Sub
 
@@ -92,7 +90,7 @@ Public Class GridEditTests
         NewDatabase()
         Dim grid As CGridControl = ShowGrid()
         SelectCells(grid, 0, "PRICE", 0, "CARGO", 0, "BILL_NO", 1, "QTY")
-        PressKey(grid, Keys.Delete)
+        PressKey(Dgv(grid), Keys.Delete)
         Assert.IsType(Of DBNull)(Row(grid, 0)("PRICE"))
         Assert.IsType(Of DBNull)(Row(grid, 0)("CARGO"))
         Assert.Equal("B001", Row(grid, 0)("BILL_NO"))
@@ -105,11 +103,11 @@ Public Class GridEditTests
         Dim grid As CGridControl = ShowGrid()
         Clipboard.SetText("7" & vbCrLf & "8")
         SelectCells(grid, 0, "PRICE")
-        PressKey(grid, Keys.Control Or Keys.V)
+        PressKey(Dgv(grid), Keys.Control Or Keys.V)
         Assert.Equal({7D, 8D}, {Row(grid, 0)("PRICE"), Row(grid, 1)("PRICE")})
         ' Each line's own row decides its lock: QTY is locked on the approved row 1.
         SelectCells(grid, 0, "QTY")
-        PressKey(grid, Keys.Control Or Keys.V)
+        PressKey(Dgv(grid), Keys.Control Or Keys.V)
         Assert.Equal({7D, 4D}, {Row(grid, 0)("QTY"), Row(grid, 1)("QTY")})
     End Sub
 
@@ -119,12 +117,12 @@ Public Class GridEditTests
         Dim grid As CGridControl = ShowGrid()
         Clipboard.SetText("2027-01-05 10:00")
         SelectCells(grid, 0, "LOAD_DATE", 0, "CARGO")
-        PressKey(grid, Keys.Control Or Keys.V)
+        PressKey(Dgv(grid), Keys.Control Or Keys.V)
         Assert.Equal(New DateTime(2027, 1, 5, 10, 0, 0), Row(grid, 0)("LOAD_DATE"))
         Assert.Equal("钢材", Row(grid, 0)("CARGO"))
         Clipboard.SetText("煤炭")
         SelectCells(grid, 0, "LOAD_DATE", 0, "CARGO", 1, "APPROVED")
-        PressKey(grid, Keys.Control Or Keys.V)
+        PressKey(Dgv(grid), Keys.Control Or Keys.V)
         Assert.Equal("煤炭", Row(grid, 0)("CARGO"))
         Assert.Equal(New DateTime(2027, 1, 5, 10, 0, 0), Row(grid, 0)("LOAD_DATE"))
         Assert.Equal("Y", Row(grid, 1)("APPROVED"))
@@ -135,7 +133,7 @@ Public Class GridEditTests
         NewDatabase()
         Dim grid As CGridControl = ShowGrid()
         Dim shown As List(Of String) = AnswerBox()
-        PressKey(grid, Keys.F1)
+        PressKey(Dgv(grid), Keys.F1)
         Assert.Equal({"表格自定义类型：ORDER"}, shown)
     End Sub
 

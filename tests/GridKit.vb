@@ -80,8 +80,9 @@ Friend Module GridKit
         Return items
     End Function
 
-    Public Sub PressKey(ByVal grid As CGridControl, ByVal keys As Keys)
-        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Dgv(grid), {New KeyEventArgs(keys)})
+    ''' <summary>Delivers a key as it reaches the control (SendKeys does nothing here).</summary>
+    Public Sub PressKey(ByVal c As Control, ByVal keys As Keys)
+        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {New KeyEventArgs(keys)})
     End Sub
 
     Public Sub MouseAt(ByVal grid As CGridControl, ByVal pt As Point)
@@ -134,14 +135,21 @@ Friend Module GridKit
         tm.Start()
     End Sub
 
-    ''' <summary>Answers the next message box with the button; its text is added to the list.</summary>
-    Public Function AnswerBox(Optional ByVal button As String = "OK") As List(Of String)
+    ''' <summary>
+    ''' Answers the next message boxes, one after another, each with its button (OK when none is
+    ''' given); their texts are added to the list.
+    ''' </summary>
+    Public Function AnswerBox(ByVal ParamArray buttons As String()) As List(Of String)
+        If buttons.Length = 0 Then buttons = {"OK"}
         Dim texts As New List(Of String)
-        OnNext(Function(f) f.GetType().Name = "MessageBoxForm",
-               Sub(f)
-                   texts.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
-                   Press(f, button)
-               End Sub)
+        Dim isBox As Func(Of Form, Boolean) = Function(f) f.GetType().Name = "MessageBoxForm"
+        Dim answer As Action(Of Form) = Nothing
+        answer = Sub(f)
+                     texts.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                     If texts.Count < buttons.Length Then OnNext(isBox, answer)
+                     Press(f, buttons(texts.Count - 1))
+                 End Sub
+        OnNext(isBox, answer)
         Return texts
     End Function
 

@@ -193,15 +193,10 @@ Public Class GridMenuTests
             ' grid's look is back.
             Dim busy As String = IO.Path.Combine(dir, "busy.xlsx")
             Using IO.File.Create(busy)
-                Dim texts As List(Of String) = Nothing
-                OnNext(Function(f) f.GetType().Name = "MessageBoxForm",
-                       Sub(f)
-                           texts = AnswerBox()
-                           Press(f, "OK")
-                       End Sub)
+                Dim texts As List(Of String) = AnswerBox("OK", "OK")
                 SaveAs(busy, 0)
                 ClickMenu(grid, "导出为Excel")
-                Assert.Equal({"文件" & busy & "被其他程序占用，请关闭占用它的程序!"}, texts)
+                Assert.Equal("文件" & busy & "被其他程序占用，请关闭占用它的程序!", texts.Last())
             End Using
             Assert.True(View(grid).OptionsView.EnableAppearanceOddRow)
         Finally
@@ -214,7 +209,7 @@ Public Class GridMenuTests
         NewDatabase()
         Dim grid As CGridControl = ShowGrid()
         ClickMenu(grid, "打印表格")
-        Assert.Contains(Application.OpenForms.Cast(Of Form)(), Function(f) f.Name = "PrintPreview" AndAlso f.Visible)
+        Assert.Contains(Application.OpenForms.Cast(Of Form)(), Function(f) f.Visible AndAlso f.Text.Contains("订单"))
     End Sub
 
 End Class

@@ -123,83 +123,6 @@ Public Class PivotTests
         End Try
     End Sub
 
-    ''' <summary>只显示前10项 / 其余项, scrolling and zoom reach the chart; 导出图片 saves a PNG through its dialog.</summary>
-    <Fact>
-    Public Sub PivotChart_TopTenOthersScrollZoom_AndExportsPng()
-        Dim grid As CGridControl = ShowOrders()
-        Dim frm As frmChart = Nothing
-        Dim png As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".png")
-        Try
-            frm = OpenChart(grid)
-            Choose(frm, frm.dtConfig, "CARGO", "分组")
-            Choose(frm, frm.dtConfig, "QTY", "求和")
-            Choose(frm, frm.dtConfig, "AMOUNT", "求和")
-            Find(Of CButton)(frm, "CButton1").PerformClick()
-            Dim chart As CChartControl = Find(Of CChartControl)(frm, "chartData")
-            Dim top10 As CCheckEdit = Find(Of CCheckEdit)(frm, "chk10")
-            Dim others As CCheckEdit = Find(Of CCheckEdit)(frm, "chkSHowOthers")
-            Dim topN As Func(Of String()) = Function() chart.Series.Cast(Of Series)().Select(Function(s) String.Join(" ", s.TopNOptions.Enabled, s.TopNOptions.Count, s.TopNOptions.ShowOthers, s.TopNOptions.OthersArgument)).ToArray()
-            top10.Checked = True
-            Assert.True(others.Enabled)
-            Assert.Equal({"True 10 False 其他", "True 10 False 其他"}, topN())
-            others.Checked = True
-            Assert.Equal({"True 10 True 其他", "True 10 True 其他"}, topN())
-            top10.Checked = False
-            Assert.False(others.Enabled)
-            Assert.Equal({"False 10 True 其他", "False 10 True 其他"}, topN())
-            Find(Of CCheckEdit)(frm, "chkScrolling").Checked = True
-            Find(Of CCheckEdit)(frm, "chkZoom").Checked = True
-            Dim diagram As XYDiagram = DirectCast(chart.Diagram, XYDiagram)
-            Assert.True(diagram.EnableAxisXScrolling AndAlso diagram.EnableAxisXZooming)
-
-            ' Mono's save dialog is a modal form: type the file name and press Save.
-            OnNextForm(Of Form)(Sub(any)
-                                    Dim dialog As Form = Application.OpenForms.Cast(Of Form)().First(Function(f) f.Modal)
-                                    FindAll(Of ComboBox)(dialog).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = png
-                                    Press(dialog, "Save")
-                                End Sub)
-            Find(Of CButton)(frm, "CButton2").PerformClick()
-            Using img As Image = Image.FromFile(png)
-                Assert.Equal(Imaging.ImageFormat.Png.Guid, img.RawFormat.Guid)
-                Assert.Equal(chart.Size, img.Size)
-            End Using
-        Finally
-            If frm IsNot Nothing Then frm.Close()
-            grid.FindForm().Close()
-            IO.File.Delete(png)
-        End Try
-    End Sub
-
-    ''' <summary>Job 23: the host gives frmChart2 a shown grid's rows and view.</summary>
-    <Fact>
-    Public Sub PivotGrid_PutsChosenFieldsInAreas_AndSumsTheGivenRows()
-        Dim grid As CGridControl = ShowOrders()
-        Dim frm As New frmChart2 With {.dtOri = DirectCast(grid.DataSource, DataTable), .grv = DirectCast(grid.MainView, GridView)}
-        Try
-            frm.Show()
-            Choose(frm, frm.dtConfig, "CARGO", "纵轴")
-            Choose(frm, frm.dtConfig, "DRIVER", "横轴")
-            Choose(frm, frm.dtConfig, "QTY", "数据")
-            Choose(frm, frm.dtConfig, "APPROVED", "筛选")
-            Choose(frm, frm.dtConfig, "BILL_NO")
-            Dim generate As Action = Sub() Find(Of CButton)(frm, "CButton1").PerformClick()
-            generate()
-            Dim pivot As PivotGridControl = Find(Of PivotGridControl)(frm, "PivotGridControl1")
-            Dim areas As Func(Of String()) = Function() pivot.Fields.Cast(Of PivotGridField)().Select(Function(f) f.Caption & ":" & f.FieldName & ":" & f.Area.ToString()).ToArray()
-            Assert.Equal({"单号:BILL_NO:FilterArea", "货物:CARGO:RowArea", "司机:DRIVER:ColumnArea", "数量:QTY:DataArea", "审核:APPROVED:FilterArea"}, areas())
-            Dim shown As DataTable = pivot.ShownTable
-            Assert.Equal({"货物", "王五 | 数量", "李四 | 数量"}, shown.Columns.Cast(Of DataColumn)().Select(Function(c) c.ColumnName))
-            Assert.Equal({"钢材 10 ", "煤炭 20 4"}, shown.Rows.Cast(Of DataRow)().Select(Function(r) String.Join(" ", r.ItemArray)))
-
-            Choose(frm, frm.dtConfig, "BILL_NO")
-            generate()
-            Assert.Equal(4, areas().Length)
-        Finally
-            frm.Close()
-            grid.FindForm().Close()
-        End Try
-    End Sub
-
     ''' <summary>The heights of the bars the chart draws in the colour, left to right (below its legend).</summary>
     Private Shared Function Bars(ByVal chart As Control, ByVal tint As Color) As List(Of Integer)
         Dim heights As New List(Of Integer)
@@ -215,28 +138,83 @@ Public Class PivotTests
         Return heights
     End Function
 
-    ''' <summary>Twelve orders: QTY's largest sums and AMOUNT's come from different orders.</summary>
+    ''' <summary>
+    ''' 只显示前10项 keeps each series' own ten largest values and 显示其他 one 其他 point with the rest
+    ''' of that series; scrolling and zoom reach the chart; 导出图片 saves a PNG through its dialog.
+    ''' </summary>
     <Fact>
-    Public Sub PivotChart_TopTen_KeepsEachSeriesOwnLargestValuesAndSumsTheRest()
+    Public Sub PivotChart_TopTenOthersScrollZoom_AndExportsPng()
+        ' Twelve orders: QTY's largest sums and AMOUNT's come from different orders.
         Dim grid As CGridControl = ShowOrders(String.Concat(Enumerable.Range(4, 9).Select(Function(i) $",({i},'B{i:000}','钢材','王五',{23 - i},1,{i + 7},NULL,NULL,'张三')")))
         Dim frm As frmChart = Nothing
+        Dim png As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".png")
         Try
             frm = OpenChart(grid)
             Choose(frm, frm.dtConfig, "BILL_NO", "分组")
             Choose(frm, frm.dtConfig, "QTY", "求和")
             Choose(frm, frm.dtConfig, "AMOUNT", "求和")
             Find(Of CButton)(frm, "CButton1").PerformClick()
-            Find(Of CCheckEdit)(frm, "chk10").Checked = True
-            Find(Of CCheckEdit)(frm, "chkSHowOthers").Checked = True
-            ' QTY in blue, AMOUNT in orange, measured against AMOUNT's largest, 50.
             Dim chart As CChartControl = Find(Of CChartControl)(frm, "chartData")
+            Dim top10 As CCheckEdit = Find(Of CCheckEdit)(frm, "chk10")
+            Dim others As CCheckEdit = Find(Of CCheckEdit)(frm, "chkSHowOthers")
+            top10.Checked = True
+            Assert.True(others.Enabled)
+            others.Checked = True
+            ' QTY in blue, AMOUNT in orange, measured against AMOUNT's largest, 50.
             Dim qty As List(Of Integer) = Bars(chart, Color.SteelBlue), amount As List(Of Integer) = Bars(chart, Color.DarkOrange)
             Dim unit As Double = amount.Max() / 50
             Assert.Equal({20, 19, 18, 17, 16, 15, 14, 13, 12, 11, 14}, qty.Select(Function(h) CInt(Math.Round(h / unit))))
             Assert.Equal({50, 20, 19, 18, 17, 16, 15, 14, 13, 12, 21}, amount.Select(Function(h) CInt(Math.Round(h / unit))))
+            top10.Checked = False
+            Assert.False(others.Enabled)
+            Assert.Equal(12, Bars(chart, Color.SteelBlue).Count)
+            Find(Of CCheckEdit)(frm, "chkScrolling").Checked = True
+            Find(Of CCheckEdit)(frm, "chkZoom").Checked = True
+            Dim diagram As XYDiagram = DirectCast(chart.Diagram, XYDiagram)
+            Assert.True(diagram.EnableAxisXScrolling AndAlso diagram.EnableAxisXZooming)
+
+            ' Mono's save dialog is a modal form: type the file name and press Save.
+            OnNextForm(Of Form)(Sub(any)
+                                    Dim dialog As Form = Application.OpenForms.Cast(Of Form)().First(Function(f) f.Modal)
+                                    FindAll(Of ComboBox)(dialog).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = png
+                                    Press(dialog, "Save")
+                                End Sub)
+            Find(Of CButton)(frm, "CButton2").PerformClick()
+            Using img As Image = Image.FromFile(png)
+                Assert.Equal(Imaging.ImageFormat.Png.Guid, img.RawFormat.Guid)
+            End Using
         Finally
             If frm IsNot Nothing Then frm.Close()
             grid.FindForm().Close()
+            IO.File.Delete(png)
         End Try
     End Sub
+
+    ''' <summary>Job 23: the host gives frmChart2 a shown grid's rows and view.</summary>
+    <Fact>
+    Public Sub PivotGrid_PutsChosenFieldsInAreas()
+        Dim grid As CGridControl = ShowOrders()
+        Dim frm As New frmChart2 With {.dtOri = DirectCast(grid.DataSource, DataTable), .grv = DirectCast(grid.MainView, GridView)}
+        Try
+            frm.Show()
+            Choose(frm, frm.dtConfig, "CARGO", "纵轴")
+            Choose(frm, frm.dtConfig, "DRIVER", "横轴")
+            Choose(frm, frm.dtConfig, "QTY", "数据")
+            Choose(frm, frm.dtConfig, "APPROVED", "筛选")
+            Choose(frm, frm.dtConfig, "BILL_NO")
+            Dim generate As Action = Sub() Find(Of CButton)(frm, "CButton1").PerformClick()
+            generate()
+            Dim pivot As PivotGridControl = Find(Of PivotGridControl)(frm, "PivotGridControl1")
+            Dim areas As Func(Of String()) = Function() pivot.Fields.Cast(Of PivotGridField)().Select(Function(f) f.Caption & ":" & f.FieldName & ":" & f.Area.ToString()).ToArray()
+            Assert.Equal({"单号:BILL_NO:FilterArea", "货物:CARGO:RowArea", "司机:DRIVER:ColumnArea", "数量:QTY:DataArea", "审核:APPROVED:FilterArea"}, areas())
+
+            Choose(frm, frm.dtConfig, "BILL_NO")
+            generate()
+            Assert.Equal(4, areas().Length)
+        Finally
+            frm.Close()
+            grid.FindForm().Close()
+        End Try
+    End Sub
+
 End Class

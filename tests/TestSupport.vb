@@ -38,11 +38,16 @@ Friend Module TestSupport
         grid.Dock = DockStyle.Fill
         f.Controls.Add(grid)
         f.Show()
-        Dim dt As DataTable = UIProxy.ExecuteQuery("CommonBiz", "GetDataBySql", grid.SQL).Tables(0)
-        dt.TableName = grid.BizTable
-        grid.DataSource = dt
+        grid.DataSource = HostRows(grid)
         Application.DoEvents()
         Return grid
+    End Function
+
+    ''' <summary>The rows of the grid's SQL, as a host loads them.</summary>
+    Public Function HostRows(ByVal grid As CGridControl) As DataTable
+        Dim dt As DataTable = UIProxy.ExecuteQuery("CommonBiz", "GetDataBySql", grid.SQL).Tables(0)
+        dt.TableName = grid.BizTable
+        Return dt
     End Function
 
     ''' <summary>
@@ -51,34 +56,6 @@ Friend Module TestSupport
     ''' </summary>
     Public Sub OnNextForm(Of T As Form)(ByVal action As Action(Of T))
         OnNext(Function(f) TypeOf f Is T, Sub(f) action(DirectCast(f, T)))
-    End Sub
-
-    ''' <summary>
-    ''' Presses the button whose text starts with the given text on the next message box: the next
-    ''' form shown that was not open at this call (so not the form the box is shown over). With
-    ''' several texts, answers that many message boxes one after another.
-    ''' </summary>
-    Public Sub AnswerMessageBox(ByVal ParamArray buttons As String())
-        If buttons.Length = 0 Then buttons = {"OK"}
-        Dim seen As New List(Of Form)(Application.OpenForms.Cast(Of Form))
-        Dim answered As Integer = 0
-        Dim tm As New Timer
-        tm.Interval = 50
-        AddHandler tm.Tick, Sub(s, e)
-                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                    If f.Visible AndAlso Not seen.Contains(f) Then
-                                        seen.Add(f)
-                                        answered += 1
-                                        If answered = buttons.Length Then
-                                            tm.Stop()
-                                            tm.Dispose()
-                                        End If
-                                        Press(f, buttons(answered - 1))
-                                        Return
-                                    End If
-                                Next
-                            End Sub
-        tm.Start()
     End Sub
 
     Public Sub Press(ByVal f As Form, ByVal buttonText As String)
