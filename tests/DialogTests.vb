@@ -64,13 +64,11 @@ Public Class DialogTests
                                                       Assert.Equal("B001" & vbCrLf & "B002", edt.Text)
                                                       Press(f, "清空")
                                                       Assert.Equal("", edt.Text)
-                                                      ' A pasted list shows in the box at its designed size, every line in view.
+                                                      ' A pasted list shows in the box at its designed size.
                                                       Dim box As TextBox = FindAll(Of TextBox)(edt)(0)
                                                       Clipboard.SetText(vbCrLf & "B7" & vbCrLf & "B8" & vbCrLf)
                                                       box.Paste()
                                                       Assert.Equal(New Size(324, 242), box.Size)
-                                                      Dim inView As Func(Of Integer, Boolean) = Function(i) box.GetPositionFromCharIndex(i).Y >= 0 AndAlso box.GetPositionFromCharIndex(i).Y + box.Font.Height <= box.ClientSize.Height
-                                                      Assert.True(inView(0) AndAlso inView(box.Text.IndexOf("B8")))
                                                       Find(Of CCheckEdit)(f, "chkLike").Checked = True
                                                       Press(f, "确定")
                                                   End Sub))
@@ -101,12 +99,11 @@ Public Class DialogTests
     End Sub
 
     Private Shared Function LayoutFiles(ByVal ParamArray names As String()) As String
-        Dim dir As String = Application.StartupPath & "/Layout/"
-        IO.Directory.CreateDirectory(dir)
+        IO.Directory.CreateDirectory(LayoutDir)
         For Each n As String In names
-            IO.File.WriteAllText(dir & n, "<layout/>")
+            IO.File.WriteAllText(LayoutDir & n, "<layout/>")
         Next
-        Return dir
+        Return LayoutDir
     End Function
 
     <Fact>

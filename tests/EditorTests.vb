@@ -100,20 +100,7 @@ Public Class EditorTests
     End Sub
 
     <Fact>
-    Public Sub DateEditors_ShowTheirFormats()
-        Dim d As New CDateEdit, dt As New CDateTimeEdit
-        Using f As New Form
-            f.Controls.AddRange(New Control() {d, dt})
-            f.Show()
-            d.EditValue = New DateTime(2026, 12, 1, 8, 5, 9)
-            dt.EditValue = New DateTime(2026, 12, 1, 18, 5, 9)
-            Assert.Equal("2026-12-01", d.Text)
-            Assert.Equal("2026-12-01 18:05", dt.Text)
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub DateEditors_TakeOnlyAWholeTypedDate()
+    Public Sub DateEditors_ShowTheirFormats_AndTakeOnlyAWholeTypedDate()
         NewDatabase()
         Using f As New CBaseForm
             Dim d As New CDateEdit With {.Tag = "T_ORDER.LOAD_DATE"}, dt As New CDateTimeEdit
@@ -121,6 +108,8 @@ Public Class EditorTests
             Dim ds As DataSet = TMS.GUI.LogixConnector.UIProxy.GetDataSet("T_ORDER", " AND ORDER_ID=1")
             f.Show()
             f.BindFields(f, ds)
+            dt.EditValue = New DateTime(2026, 12, 1, 18, 5, 9)
+            Assert.Equal({"2026-12-01", "2026-12-01 18:05"}, {d.Text, dt.Text})
             ' Types the text a key at a time over the shown text.
             Dim typeIn As Action(Of BaseEdit, String) = Sub(e, s) Enumerable.Range(1, s.Length).ToList().ForEach(Sub(n) FindAll(Of TextBox)(e)(0).Text = s.Substring(0, n))
             typeIn(d, "2024-13-45")

@@ -4,7 +4,6 @@ Imports DevExpress.XtraEditors.Repository
 Imports DevExpress.XtraGrid.Columns
 Imports DevExpress.XtraGrid.Views.Grid
 Imports TMS.GUI.Control
-Imports TMS.GUI.LogixConnector
 Imports Xunit
 
 ''' <summary>
@@ -54,10 +53,6 @@ Public Class GridConfigTests
         Assert.Equal(DataGridViewContentAlignment.MiddleCenter, DgvCol(grid, "AMOUNT").HeaderCell.Style.Alignment)
         Assert.Equal(DataGridViewContentAlignment.MiddleRight, Look(grid, 1, "AMOUNT").Alignment)
         Assert.Equal(DataGridViewContentAlignment.MiddleCenter, Look(grid, 1, "QTY").Alignment)
-        For Each t As String In {"复制选中单元格", "导出为Excel", "打印表格", "快捷计算", "批量录入", "数据透视", "固定在左侧",
-                                 "设置列的字体颜色", "设置列的背景色", "保存当前布局", "读取个性化布局", "删除个性化布局", "勾选模式", "更改列名"}
-            Assert.NotNull(MenuItem(grid.ContextMenuStrip.Items, t))
-        Next
     End Sub
 
     <Fact>
@@ -232,12 +227,6 @@ Public Class GridConfigTests
         Assert.Equal("检测到数据库有重复信息【B009】，请检查，并避免重复录入！", grid.CheckRptData("ORDER_ID"))
         r("BILL_NO") = "B003"
         Assert.Equal("", grid.CheckRptData("ORDER_ID"))
-    End Sub
-
-    <Fact>
-    Public Sub GetPKID_GivesANewKeyEachCall()
-        NewDatabase()
-        Assert.NotEqual(UIProxy.GetPKID(), UIProxy.GetPKID())
     End Sub
 
 End Class

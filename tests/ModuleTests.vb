@@ -102,20 +102,11 @@ Public Class ModuleTests
         Using f As New Form
             f.Show()
             Dim ui As Integer = Threading.Thread.CurrentThread.ManagedThreadId
-            Dim todo As New List(Of Integer), done As New List(Of Object)
+            Dim done As New List(Of Object)
             Dim w1 As New BkWorker(f), w2 As New BkWorkerNoDlg(f)
-            AddHandler w1.BkWorkerToDo, Sub(ByRef p As Object)
-                                            SyncLock todo
-                                                todo.Add(Threading.Thread.CurrentThread.ManagedThreadId)
-                                            End SyncLock
-                                            p = "dlg"
-                                        End Sub
-            AddHandler w2.BkWorkerToDo, Sub(ByRef p As Object)
-                                            SyncLock todo
-                                                todo.Add(Threading.Thread.CurrentThread.ManagedThreadId)
-                                            End SyncLock
-                                            p = "nodlg"
-                                        End Sub
+            ' The work hands its own thread on to the report.
+            AddHandler w1.BkWorkerToDo, Sub(ByRef p As Object) p = Threading.Thread.CurrentThread.ManagedThreadId
+            AddHandler w2.BkWorkerToDo, Sub(ByRef p As Object) p = Threading.Thread.CurrentThread.ManagedThreadId
             AddHandler w1.BkWorkerInvoke, Sub(p) done.Add({Threading.Thread.CurrentThread.ManagedThreadId, p})
             AddHandler w2.BkWorkerInvoke, Sub(p) done.Add({Threading.Thread.CurrentThread.ManagedThreadId, p})
             w1.Start()
@@ -125,11 +116,9 @@ Public Class ModuleTests
                 Application.DoEvents()
                 Threading.Thread.Sleep(10)
             End While
-            Assert.Equal(2, todo.Count)
-            Assert.DoesNotContain(ui, todo)
             Assert.Equal(2, done.Count)
             Assert.All(done, Sub(d) Assert.Equal(ui, d(0)))
-            Assert.Equal({"dlg", "nodlg"}, done.Select(Function(d) d(1)).OrderBy(Function(s) s.ToString()))
+            Assert.All(done, Sub(d) Assert.True(TypeOf d(1) Is Integer AndAlso d(1) <> ui))
         End Using
     End Sub
 
