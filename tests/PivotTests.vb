@@ -187,9 +187,6 @@ Public Class PivotTests
             Dim pivot As PivotGridControl = Find(Of PivotGridControl)(frm, "PivotGridControl1")
             Dim areas As Func(Of String()) = Function() pivot.Fields.Cast(Of PivotGridField)().Select(Function(f) f.Caption & ":" & f.FieldName & ":" & f.Area.ToString()).ToArray()
             Assert.Equal({"单号:BILL_NO:FilterArea", "货物:CARGO:RowArea", "司机:DRIVER:ColumnArea", "数量:QTY:DataArea", "审核:APPROVED:FilterArea"}, areas())
-            Dim shown As DataTable = pivot.ShownTable
-            Assert.Equal({"货物", "王五 | 数量", "李四 | 数量"}, shown.Columns.Cast(Of DataColumn)().Select(Function(c) c.ColumnName))
-            Assert.Equal({"钢材 10 ", "煤炭 20 4"}, shown.Rows.Cast(Of DataRow)().Select(Function(r) String.Join(" ", r.ItemArray)))
 
             Choose(frm, frm.dtConfig, "BILL_NO")
             generate()

@@ -13,8 +13,6 @@ Namespace DevExpress.XtraEditors.Controls
         Flat
         HotFlat
         UltraFlat
-        Style3D
-        Office2003
     End Enum
 
     Public Enum TextEditStyles
@@ -25,20 +23,14 @@ Namespace DevExpress.XtraEditors.Controls
 
     Public Enum SearchMode
         OnlyInPopup
-        AutoComplete
-        AutoFilter
     End Enum
 
     Public Enum PictureSizeMode
         Clip
         Stretch
-        Zoom
-        Squeeze
     End Enum
 
     Public Enum StyleIndeterminate
-        Checked
-        Unchecked
         Inactive
         Grayed
     End Enum
@@ -47,7 +39,6 @@ Namespace DevExpress.XtraEditors.Controls
         Ellipsis
         Combo
         Down
-        Glyph
     End Enum
 
     Public Class EditorButton
@@ -110,8 +101,6 @@ Namespace DevExpress.XtraEditors.Controls
     Public Class BaseContainerValidateEditorEventArgs
         Inherits EventArgs
         Public Property Value As Object
-        Public Property Valid As Boolean = True
-        Public Property ErrorText As String = ""
         Public Sub New(ByVal value As Object)
             Me.Value = value
         End Sub

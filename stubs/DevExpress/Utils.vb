@@ -13,14 +13,11 @@ Namespace DevExpress.Utils
 
     Public Enum FormatType
         None
-        Numeric
         DateTime
-        Custom
     End Enum
 
     Public Enum DefaultBoolean
         [True]
-        [False]
         [Default]
     End Enum
 

@@ -324,7 +324,7 @@ Namespace DevExpress.XtraCharts
             Return points
         End Function
 
-        Private Shared Function ToDecimal(ByVal value As Object) As Decimal
+        Friend Shared Function ToDecimal(ByVal value As Object) As Decimal
             If value Is Nothing OrElse IsDBNull(value) Then Return 0
             Try
                 Return Convert.ToDecimal(value)

@@ -11,10 +11,8 @@ Namespace DevExpress.XtraEditors
     Public Enum ImageLocation
         [Default]
         TopCenter
-        MiddleLeft
         MiddleCenter
         MiddleRight
-        BottomCenter
     End Enum
 
     ''' <summary>
@@ -27,7 +25,6 @@ Namespace DevExpress.XtraEditors
         Protected Inner As Control
         Private fEditValue As Object
         Protected Syncing As Boolean
-        Public Event EditValueChanged As EventHandler
         Public Event PropertiesChanged As EventHandler
         Public Property EnterMoveNextControl As Boolean
         Public ReadOnly Property LookAndFeel As New UserLookAndFeel
@@ -96,7 +93,6 @@ Namespace DevExpress.XtraEditors
                 fEditValue = value
                 PushBindings()
                 ShowValue()
-                OnEditValueChanged()
             End Set
         End Property
 
@@ -113,10 +109,6 @@ Namespace DevExpress.XtraEditors
                 End If
             End Set
         End Property
-
-        Protected Overridable Sub OnEditValueChanged()
-            RaiseEvent EditValueChanged(Me, EventArgs.Empty)
-        End Sub
 
         ''' <summary>
         ''' The text that shows a value.
@@ -151,7 +143,6 @@ Namespace DevExpress.XtraEditors
             If ParseText(Inner.Text, v) AndAlso Not Object.Equals(fEditValue, v) Then
                 fEditValue = v
                 PushBindings()
-                OnEditValueChanged()
             End If
             OnTextChanged(EventArgs.Empty)
         End Sub
@@ -571,7 +562,7 @@ Namespace DevExpress.XtraEditors
             DirectCast(Inner, PictureBox).Image = TryCast(v, Image)
         End Sub
         Protected Overrides Sub UpdateView()
-            Dim modes() As PictureBoxSizeMode = {PictureBoxSizeMode.Normal, PictureBoxSizeMode.StretchImage, PictureBoxSizeMode.Zoom, PictureBoxSizeMode.Zoom}
+            Dim modes() As PictureBoxSizeMode = {PictureBoxSizeMode.Normal, PictureBoxSizeMode.StretchImage}
             DirectCast(Inner, PictureBox).SizeMode = modes(Properties.SizeMode)
         End Sub
     End Class

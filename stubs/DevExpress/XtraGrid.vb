@@ -255,19 +255,14 @@ Namespace DevExpress.XtraGrid.Views.Base
         Inherits EventArgs
         Public Property RowHandle As Integer
         Public Property Column As GridColumn
-        Public Property Value As Object
     End Class
 
     Public Class FocusedRowChangedEventArgs
         Inherits EventArgs
-        Public Property PrevFocusedRowHandle As Integer
-        Public Property FocusedRowHandle As Integer
     End Class
 
     Public Class FocusedColumnChangedEventArgs
         Inherits EventArgs
-        Public Property PrevFocusedColumn As GridColumn
-        Public Property FocusedColumn As GridColumn
     End Class
 
     ' A view of a grid's data. BeginInit/EndInit hold back showing changes until the end.

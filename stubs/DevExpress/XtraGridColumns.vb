@@ -217,20 +217,6 @@ Namespace DevExpress.XtraGrid.Columns
             _view.OnColumnChanged(item, True)
         End Sub
 
-        Protected Overrides Sub SetItem(ByVal index As Integer, ByVal item As GridColumn)
-            Me(index).View = Nothing
-            item.View = _view
-            MyBase.SetItem(index, item)
-            _view.OnColumnChanged(item, True)
-        End Sub
-
-        Protected Overrides Sub RemoveItem(ByVal index As Integer)
-            Dim c As GridColumn = Me(index)
-            c.View = Nothing
-            MyBase.RemoveItem(index)
-            _view.OnColumnChanged(c, True)
-        End Sub
-
         Protected Overrides Sub ClearItems()
             For Each c As GridColumn In Me
                 c.View = Nothing

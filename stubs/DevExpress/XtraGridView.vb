@@ -523,15 +523,13 @@ Namespace DevExpress.XtraGrid.Views.Grid
             Dim h As Integer = FocusedRowHandle
             Dim c As GridColumn = FocusedColumn
             If h <> _prevRow Then
-                Dim old As Integer = _prevRow
                 _prevRow = h
                 _dgv.Invalidate()
-                RaiseEvent FocusedRowChanged(Me, New FocusedRowChangedEventArgs With {.PrevFocusedRowHandle = old, .FocusedRowHandle = h})
+                RaiseEvent FocusedRowChanged(Me, New FocusedRowChangedEventArgs())
             End If
             If c IsNot _prevColumn Then
-                Dim old As GridColumn = _prevColumn
                 _prevColumn = c
-                RaiseEvent FocusedColumnChanged(Me, New FocusedColumnChangedEventArgs With {.PrevFocusedColumn = old, .FocusedColumn = c})
+                RaiseEvent FocusedColumnChanged(Me, New FocusedColumnChangedEventArgs())
             End If
         End Sub
 
@@ -586,7 +584,7 @@ Namespace DevExpress.XtraGrid.Views.Grid
             Catch ex As Exception When TypeOf ex Is ArgumentException OrElse TypeOf ex Is FormatException OrElse TypeOf ex Is InvalidCastException OrElse TypeOf ex Is OverflowException
                 Return
             End Try
-            If column IsNot Nothing Then RaiseEvent CellValueChanged(Me, New CellValueChangedEventArgs With {.RowHandle = rowHandle, .Column = column, .Value = value})
+            If column IsNot Nothing Then RaiseEvent CellValueChanged(Me, New CellValueChangedEventArgs With {.RowHandle = rowHandle, .Column = column})
             RefreshRow(rowHandle)
         End Sub
 
@@ -662,7 +660,6 @@ Namespace DevExpress.XtraGrid.Views.Grid
             If (IsNothingOrNull(old) AndAlso IsNothingOrNull(v)) OrElse (old IsNot Nothing AndAlso old.Equals(v)) Then Return
             Dim a As New BaseContainerValidateEditorEventArgs(v)
             RaiseEvent ValidatingEditor(Me, a)
-            If Not a.Valid Then Return
             WriteCell(e.RowIndex, gc.FieldName, gc, a.Value)
             If ce IsNot Nothing Then ce.RaiseCheckedChanged(ce)
         End Sub

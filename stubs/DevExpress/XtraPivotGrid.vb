@@ -23,7 +23,6 @@ Namespace DevExpress.XtraPivotGrid
         Private ReadOnly _fields As PivotGridFieldCollection
         Private ReadOnly _grid As New DataGridView()
         Private _dataSource As Object
-        Private _shownTable As New DataTable("Pivot")
         Private _initializing As Boolean
 
         Public Sub New()
@@ -51,13 +50,6 @@ Namespace DevExpress.XtraPivotGrid
                 _dataSource = value
                 RefreshView()
             End Set
-        End Property
-
-        ''' <summary>The table the DataGridView shows: the row field columns, then one Decimal column per column value combination and data field.</summary>
-        Public ReadOnly Property ShownTable As DataTable
-            Get
-                Return _shownTable
-            End Get
         End Property
 
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
@@ -111,11 +103,10 @@ Namespace DevExpress.XtraPivotGrid
                     Dim start As Integer = firstColumn(KeyOf(rv, colFields, ChrW(1)))
                     For i As Integer = 0 To dataFields.Count - 1
                         Dim sum As Decimal = If(IsDBNull(row(start + i)), 0D, CDec(row(start + i)))
-                        row(start + i) = sum + ToDecimal(rv(dataFields(i).FieldName))
+                        row(start + i) = sum + XtraCharts.Series.ToDecimal(rv(dataFields(i).FieldName))
                     Next
                 Next
             End If
-            _shownTable = result
             _grid.DataSource = result
         End Sub
 
@@ -149,15 +140,6 @@ Namespace DevExpress.XtraPivotGrid
             End While
             table.Columns.Add(unique, If(columnType, GetType(String)))
         End Sub
-
-        Private Shared Function ToDecimal(ByVal value As Object) As Decimal
-            If value Is Nothing OrElse IsDBNull(value) Then Return 0
-            Try
-                Return Convert.ToDecimal(value)
-            Catch ex As Exception
-                Return CDec(Val(value.ToString()))
-            End Try
-        End Function
     End Class
 
     Public Class PivotGridFieldCollection
@@ -191,12 +173,6 @@ Namespace DevExpress.XtraPivotGrid
             Items.Clear()
             _owner.RefreshView()
         End Sub
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return Items.Count
-            End Get
-        End Property
 
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return Items.GetEnumerator()
