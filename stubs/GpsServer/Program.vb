@@ -14,11 +14,15 @@ Module Program
     Private Const TimeFormat As String = "yyyyMMddHHmmss"
 
     Private Class Car
-        Public Group As String, Id As String, Plate As String
+        Public Group As String
+        Public Id As String
+        Public Plate As String
     End Class
 
     Private Class Reading
-        Public CarId As String, Time As DateTime, Km As Decimal
+        Public CarId As String
+        Public Time As DateTime
+        Public Km As Decimal
     End Class
 
     Private ReadOnly Cars As New List(Of Car)
@@ -52,7 +56,8 @@ Module Program
         While True ' One request per connection, one connection at a time.
             Using client As TcpClient = listener.AcceptTcpClient()
                 Try
-                    client.ReceiveTimeout = 10000 : client.SendTimeout = 10000
+                    client.ReceiveTimeout = 10000
+                    client.SendTimeout = 10000
                     Serve(client.GetStream())
                 Catch ex As Exception
                     Console.Error.WriteLine(ex.Message)
@@ -81,7 +86,8 @@ Module Program
 
     ' Reads the request line and headers up to the blank line, discards a Content-Length body, answers.
     Private Sub Serve(stream As NetworkStream)
-        Dim head As New List(Of Byte), text As String = ""
+        Dim head As New List(Of Byte)
+        Dim text As String = ""
         Do
             Dim b As Integer = stream.ReadByte()
             If b < 0 Then Return ' closed before a whole request arrived
@@ -95,18 +101,23 @@ Module Program
             Dim c As Integer = h.IndexOf(":"c)
             If c > 0 AndAlso h.Substring(0, c).Trim().Equals("Content-Length", StringComparison.OrdinalIgnoreCase) Then length = Long.Parse(h.Substring(c + 1).Trim(), CultureInfo.InvariantCulture)
         Next
-        Dim buf(4095) As Byte, got As Integer = 1
+        Dim buf(4095) As Byte
+        Dim got As Integer = 1
         While length > 0 AndAlso got > 0 ' discard the body
             got = stream.Read(buf, 0, CInt(Math.Min(buf.Length, length)))
             length -= got
         End While
         Dim target As String() = If(lines.Length > 0, lines(0).Split(" "c), New String() {})
-        If target.Length < 3 Then Reply(stream, "400 Bad Request", "") : Return
+        If target.Length < 3 Then
+            Reply(stream, "400 Bad Request", "")
+            Return
+        End If
         Dim url As String = target(1)
         If url.Contains("://") Then url = New Uri(url).PathAndQuery ' absolute-form request target
         Dim qpos As Integer = url.IndexOf("?"c)
         If Not If(qpos < 0, url, url.Substring(0, qpos)).EndsWith("gps.php", StringComparison.Ordinal) Then
-            Reply(stream, "404 Not Found", "") : Return
+            Reply(stream, "404 Not Found", "")
+            Return
         End If
         Dim q As New NameValueCollection()
         If qpos >= 0 Then
@@ -140,10 +151,12 @@ Module Program
                 Next
                 code = 1
             Case "getMeters"
-                Dim s, e As DateTime
+                Dim s As DateTime
+                Dim e As DateTime
                 If DateTime.TryParseExact(q("stime"), TimeFormat, CultureInfo.InvariantCulture, DateTimeStyles.None, s) AndAlso
                    DateTime.TryParseExact(q("etime"), TimeFormat, CultureInfo.InvariantCulture, DateTimeStyles.None, e) Then
-                    Dim sum As Decimal = 0, found As Boolean = False
+                    Dim sum As Decimal = 0
+                    Dim found As Boolean = False
                     For Each r As Reading In Readings
                         If r.CarId = q("car_id") AndAlso r.Time >= s AndAlso r.Time <= e Then
                             sum += r.Km
