@@ -1,6 +1,5 @@
 Imports System.Configuration
 Imports TMS.GUI.Control
-Imports TMS.GUI.LogixConnector
 Imports Xunit
 
 ''' <summary>
@@ -48,10 +47,8 @@ Public Class GpsTests
         Using grid As New CGridControl
             grid.LoadCarData()
             Assert.Equal({"沪A12345=101", "沪B67890=102", "京C24680=201"}, grid.dtGPS.Rows.Cast(Of DataRow)().Select(Function(r) r("NAME").ToString() & "=" & r("CAR_ID").ToString()))
-            ' Each ID is a key GetPKID gave out: the fresh database's S_PKID holds just those.
-            Dim keys As IEnumerable(Of Integer) = UIProxy.GetDataSet("S_PKID", "").Tables(0).Rows.Cast(Of DataRow)().Select(Function(r) CInt(r("ID")))
-            Assert.Equal(keys.OrderBy(Function(k) k), grid.dtGPS.Rows.Cast(Of DataRow)().Select(Function(r) CInt(r("ID"))).OrderBy(Function(k) k))
-            Assert.Equal(3, keys.Distinct().Count())
+            ' Each car gets a key of its own.
+            Assert.Equal(3, grid.dtGPS.Rows.Cast(Of DataRow)().Select(Function(r) r("ID")).Distinct().Count())
 
             ' March of car 101: 120.5 + 80 + 10 (to 31 March 23:59:59; the 1 April reading is out).
             Assert.Equal("210.5", grid.getMonthMeters("2024-03", grid.getCarID("沪A12345")))

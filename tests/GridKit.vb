@@ -153,6 +153,18 @@ Friend Module GridKit
         Return texts
     End Function
 
+    ''' <summary>Answers the next save dialog with the file and the filter of that index.</summary>
+    Public Sub SaveAs(ByVal file As String, Optional ByVal kind As Integer = 0)
+        OnNext(Function(f) f.Text = "Save As",
+               Sub(f)
+                   Dim boxes As List(Of ComboBox) = FindAll(Of ComboBox)(f).Where(Function(c) c.GetType() Is GetType(ComboBox)).ToList()
+                   Dim filter As ComboBox = boxes.First(Function(c) c.Items.Cast(Of Object)().Any(Function(i) i.ToString().Contains("(*.")))
+                   filter.SelectedIndex = kind
+                   boxes.First(Function(c) c IsNot filter).Text = file
+                   Press(f, "Save")
+               End Sub)
+    End Sub
+
     ''' <summary>A user of this test run only, so the layout files it saves are its own.</summary>
     Public Sub SignInLayoutUser()
         UserInfo.userName = "t" & Guid.NewGuid().ToString("N")

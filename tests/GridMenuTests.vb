@@ -156,18 +156,6 @@ Public Class GridMenuTests
         Assert.Equal(FilterPopupMode.DateAlt, View(grid).Columns("LOAD_DATE").OptionsFilter.FilterPopupMode)
     End Sub
 
-    ''' <summary>Answers the next save dialog with the file and the filter (0 xlsx, 1 xls).</summary>
-    Private Shared Sub SaveAs(ByVal file As String, ByVal kind As Integer)
-        OnNext(Function(f) f.Text = "Save As",
-               Sub(f)
-                   Dim boxes As List(Of ComboBox) = FindAll(Of ComboBox)(f).Where(Function(c) c.GetType() Is GetType(ComboBox)).ToList()
-                   Dim filter As ComboBox = boxes.First(Function(c) c.Items.Cast(Of Object)().Any(Function(i) i.ToString().StartsWith("Excel")))
-                   filter.SelectedIndex = kind
-                   boxes.First(Function(c) c IsNot filter).Text = file
-                   Press(f, "Save")
-               End Sub)
-    End Sub
-
     <Fact>
     Public Sub ExportToExcel_WritesXlsxAndXlsWithTheShownRows_OrSaysTheFileIsInUse()
         NewDatabase()
@@ -194,7 +182,7 @@ Public Class GridMenuTests
             Dim busy As String = IO.Path.Combine(dir, "busy.xlsx")
             Using IO.File.Create(busy)
                 Dim texts As List(Of String) = AnswerBox("OK", "OK")
-                SaveAs(busy, 0)
+                SaveAs(busy)
                 ClickMenu(grid, "导出为Excel")
                 Assert.Equal("文件" & busy & "被其他程序占用，请关闭占用它的程序!", texts.Last())
             End Using

@@ -11,6 +11,7 @@ Imports Xunit
 ''' in the form's field list as a user does.
 ''' </summary>
 Public Class PivotTests
+    Inherits GridTest
 
     ''' <summary>The seed orders plus a second 煤炭 order, shown in the configured grid.</summary>
     Private Shared Function ShowOrders(Optional ByVal moreRows As String = "") As CGridControl
@@ -20,7 +21,7 @@ Public Class PivotTests
     End Function
 
     Private Shared Function OpenChart(ByVal grid As CGridControl) As frmChart
-        grid.ContextMenuStrip.Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = "数据透视").PerformClick()
+        ClickMenu(grid, "数据透视")
         Return Application.OpenForms.OfType(Of frmChart)().Single()
     End Function
 
@@ -59,32 +60,26 @@ Public Class PivotTests
     <Fact>
     Public Sub PivotChart_FromGridMenu_GroupsSumsCountsAveragesIntoListAndSeries()
         Dim grid As CGridControl = ShowOrders()
-        Dim frm As frmChart = Nothing
-        Try
-            frm = OpenChart(grid)
-            Choose(frm, frm.dtConfig, "CARGO", "分组")
-            Choose(frm, frm.dtConfig, "QTY", "求和")
-            Choose(frm, frm.dtConfig, "PRICE", "计数")
-            Choose(frm, frm.dtConfig, "AMOUNT", "平均", "饼图")
-            Find(Of CButton)(frm, "CButton1").PerformClick()
+        Dim frm As frmChart = OpenChart(grid)
+        Choose(frm, frm.dtConfig, "CARGO", "分组")
+        Choose(frm, frm.dtConfig, "QTY", "求和")
+        Choose(frm, frm.dtConfig, "PRICE", "计数")
+        Choose(frm, frm.dtConfig, "AMOUNT", "平均", "饼图")
+        Find(Of CButton)(frm, "CButton1").PerformClick()
 
-            ' Sorted descending by the first aggregate (QTY): 煤炭 24 before 钢材 10.
-            Assert.Equal({"CARGO=煤炭 QTY=24 PRICE=2 AMOUNT=15", "CARGO=钢材 QTY=10 PRICE=1 AMOUNT=50"}, ListRows(frm, "CARGO", "QTY", "PRICE", "AMOUNT"))
-            Dim gvList As GridView = DirectCast(Find(Of CGridControl)(frm, "grdList").MainView, GridView)
-            Assert.False(gvList.Columns("MY_COL").Visible)
-            Assert.Equal({"货物", "数量", "单价", "金额"}, {"CARGO", "QTY", "PRICE", "AMOUNT"}.Select(Function(f) gvList.Columns(f).Caption))
+        ' Sorted descending by the first aggregate (QTY): 煤炭 24 before 钢材 10.
+        Assert.Equal({"CARGO=煤炭 QTY=24 PRICE=2 AMOUNT=15", "CARGO=钢材 QTY=10 PRICE=1 AMOUNT=50"}, ListRows(frm, "CARGO", "QTY", "PRICE", "AMOUNT"))
+        Dim gvList As GridView = DirectCast(Find(Of CGridControl)(frm, "grdList").MainView, GridView)
+        Assert.False(gvList.Columns("MY_COL").Visible)
+        Assert.Equal({"货物", "数量", "单价", "金额"}, {"CARGO", "QTY", "PRICE", "AMOUNT"}.Select(Function(f) gvList.Columns(f).Caption))
 
-            Dim chart As CChartControl = Find(Of CChartControl)(frm, "chartData")
-            Dim series As List(Of Series) = chart.Series.Cast(Of Series)().ToList()
-            Assert.Same(Find(Of CGridControl)(frm, "grdList").DataSource, chart.DataSource)
-            Assert.Equal({"数量:QTY", "单价:PRICE", "金额:AMOUNT"}, series.Select(Function(s) s.Name & ":" & s.ValueDataMembers(0)))
-            Assert.All(series, Sub(s) Assert.Equal("MY_COL", s.ArgumentDataMember))
-            Assert.Equal(PointView.ArgumentAndValues, series(2).PointOptions.PointView)
-            Assert.Equal(NumericFormat.Percent, series(2).PointOptions.ValueNumericOptions.Format)
-        Finally
-            If frm IsNot Nothing Then frm.Close()
-            grid.FindForm().Close()
-        End Try
+        Dim chart As CChartControl = Find(Of CChartControl)(frm, "chartData")
+        Dim series As List(Of Series) = chart.Series.Cast(Of Series)().ToList()
+        Assert.Same(Find(Of CGridControl)(frm, "grdList").DataSource, chart.DataSource)
+        Assert.Equal({"数量:QTY", "单价:PRICE", "金额:AMOUNT"}, series.Select(Function(s) s.Name & ":" & s.ValueDataMembers(0)))
+        Assert.All(series, Sub(s) Assert.Equal("MY_COL", s.ArgumentDataMember))
+        Assert.Equal(PointView.ArgumentAndValues, series(2).PointOptions.PointView)
+        Assert.Equal(NumericFormat.Percent, series(2).PointOptions.ValueNumericOptions.Format)
     End Sub
 
     ''' <summary>
@@ -95,32 +90,26 @@ Public Class PivotTests
     <Fact>
     Public Sub PivotChart_GroupsByEveryTickedField_EmptyAndQuotedValues_ClearsWithoutAggregate()
         Dim grid As CGridControl = ShowOrders(",(4,'B004',NULL,'O''Neil',7,1,7,NULL,NULL,'张三')")
-        Dim frm As frmChart = Nothing
-        Try
-            frm = OpenChart(grid)
-            Choose(frm, frm.dtConfig, "CARGO")
-            Choose(frm, frm.dtConfig, "DRIVER", "分组")
-            Choose(frm, frm.dtConfig, "QTY", "求和")
-            Find(Of CButton)(frm, "CButton1").PerformClick()
-            Assert.Equal({"MY_COL=煤炭_王五 QTY=20", "MY_COL=钢材_王五 QTY=10", "MY_COL=_O'Neil QTY=7", "MY_COL=煤炭_李四 QTY=4"}, ListRows(frm, "MY_COL", "QTY"))
+        Dim frm As frmChart = OpenChart(grid)
+        Choose(frm, frm.dtConfig, "CARGO")
+        Choose(frm, frm.dtConfig, "DRIVER", "分组")
+        Choose(frm, frm.dtConfig, "QTY", "求和")
+        Find(Of CButton)(frm, "CButton1").PerformClick()
+        Assert.Equal({"MY_COL=煤炭_王五 QTY=20", "MY_COL=钢材_王五 QTY=10", "MY_COL=_O'Neil QTY=7", "MY_COL=煤炭_李四 QTY=4"}, ListRows(frm, "MY_COL", "QTY"))
 
-            Choose(frm, frm.dtConfig, "QTY")
-            Find(Of CButton)(frm, "CButton1").PerformClick()
-            Dim chart As CChartControl = Find(Of CChartControl)(frm, "chartData")
-            Assert.Null(Find(Of CGridControl)(frm, "grdList").DataSource)
-            Assert.Null(chart.DataSource)
-            Assert.Empty(chart.Series.Cast(Of Series)())
+        Choose(frm, frm.dtConfig, "QTY")
+        Find(Of CButton)(frm, "CButton1").PerformClick()
+        Dim chart As CChartControl = Find(Of CChartControl)(frm, "chartData")
+        Assert.Null(Find(Of CGridControl)(frm, "grdList").DataSource)
+        Assert.Null(chart.DataSource)
+        Assert.Empty(chart.Series.Cast(Of Series)())
 
-            ' Only a value field ticked, no group: the click ends without a throw.
-            Choose(frm, frm.dtConfig, "CARGO")
-            Choose(frm, frm.dtConfig, "DRIVER")
-            Choose(frm, frm.dtConfig, "QTY", "求和")
-            Find(Of CButton)(frm, "CButton1").PerformClick()
-            Assert.Empty(chart.Series.Cast(Of Series)())
-        Finally
-            If frm IsNot Nothing Then frm.Close()
-            grid.FindForm().Close()
-        End Try
+        ' Only a value field ticked, no group: the click ends without a throw.
+        Choose(frm, frm.dtConfig, "CARGO")
+        Choose(frm, frm.dtConfig, "DRIVER")
+        Choose(frm, frm.dtConfig, "QTY", "求和")
+        Find(Of CButton)(frm, "CButton1").PerformClick()
+        Assert.Empty(chart.Series.Cast(Of Series)())
     End Sub
 
     ''' <summary>The heights of the bars the chart draws in the colour, left to right (below its legend).</summary>
@@ -146,48 +135,37 @@ Public Class PivotTests
     Public Sub PivotChart_TopTenOthersScrollZoom_AndExportsPng()
         ' Twelve orders: QTY's largest sums and AMOUNT's come from different orders.
         Dim grid As CGridControl = ShowOrders(String.Concat(Enumerable.Range(4, 9).Select(Function(i) $",({i},'B{i:000}','钢材','王五',{23 - i},1,{i + 7},NULL,NULL,'张三')")))
-        Dim frm As frmChart = Nothing
         Dim png As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".png")
-        Try
-            frm = OpenChart(grid)
-            Choose(frm, frm.dtConfig, "BILL_NO", "分组")
-            Choose(frm, frm.dtConfig, "QTY", "求和")
-            Choose(frm, frm.dtConfig, "AMOUNT", "求和")
-            Find(Of CButton)(frm, "CButton1").PerformClick()
-            Dim chart As CChartControl = Find(Of CChartControl)(frm, "chartData")
-            Dim top10 As CCheckEdit = Find(Of CCheckEdit)(frm, "chk10")
-            Dim others As CCheckEdit = Find(Of CCheckEdit)(frm, "chkSHowOthers")
-            top10.Checked = True
-            Assert.True(others.Enabled)
-            others.Checked = True
-            ' QTY in blue, AMOUNT in orange, measured against AMOUNT's largest, 50.
-            Dim qty As List(Of Integer) = Bars(chart, Color.SteelBlue), amount As List(Of Integer) = Bars(chart, Color.DarkOrange)
-            Dim unit As Double = amount.Max() / 50
-            Assert.Equal({20, 19, 18, 17, 16, 15, 14, 13, 12, 11, 14}, qty.Select(Function(h) CInt(Math.Round(h / unit))))
-            Assert.Equal({50, 20, 19, 18, 17, 16, 15, 14, 13, 12, 21}, amount.Select(Function(h) CInt(Math.Round(h / unit))))
-            top10.Checked = False
-            Assert.False(others.Enabled)
-            Assert.Equal(12, Bars(chart, Color.SteelBlue).Count)
-            Find(Of CCheckEdit)(frm, "chkScrolling").Checked = True
-            Find(Of CCheckEdit)(frm, "chkZoom").Checked = True
-            Dim diagram As XYDiagram = DirectCast(chart.Diagram, XYDiagram)
-            Assert.True(diagram.EnableAxisXScrolling AndAlso diagram.EnableAxisXZooming)
+        Dim frm As frmChart = OpenChart(grid)
+        Choose(frm, frm.dtConfig, "BILL_NO", "分组")
+        Choose(frm, frm.dtConfig, "QTY", "求和")
+        Choose(frm, frm.dtConfig, "AMOUNT", "求和")
+        Find(Of CButton)(frm, "CButton1").PerformClick()
+        Dim chart As CChartControl = Find(Of CChartControl)(frm, "chartData")
+        Dim top10 As CCheckEdit = Find(Of CCheckEdit)(frm, "chk10")
+        Dim others As CCheckEdit = Find(Of CCheckEdit)(frm, "chkSHowOthers")
+        top10.Checked = True
+        Assert.True(others.Enabled)
+        others.Checked = True
+        ' QTY in blue, AMOUNT in orange, measured against AMOUNT's largest, 50.
+        Dim qty As List(Of Integer) = Bars(chart, Color.SteelBlue), amount As List(Of Integer) = Bars(chart, Color.DarkOrange)
+        Dim unit As Double = amount.Max() / 50
+        Assert.Equal({20, 19, 18, 17, 16, 15, 14, 13, 12, 11, 14}, qty.Select(Function(h) CInt(Math.Round(h / unit))))
+        Assert.Equal({50, 20, 19, 18, 17, 16, 15, 14, 13, 12, 21}, amount.Select(Function(h) CInt(Math.Round(h / unit))))
+        top10.Checked = False
+        Assert.False(others.Enabled)
+        Assert.Equal(12, Bars(chart, Color.SteelBlue).Count)
+        Find(Of CCheckEdit)(frm, "chkScrolling").Checked = True
+        Find(Of CCheckEdit)(frm, "chkZoom").Checked = True
+        Dim diagram As XYDiagram = DirectCast(chart.Diagram, XYDiagram)
+        Assert.True(diagram.EnableAxisXScrolling AndAlso diagram.EnableAxisXZooming)
 
-            ' Mono's save dialog is a modal form: type the file name and press Save.
-            OnNextForm(Of Form)(Sub(any)
-                                    Dim dialog As Form = Application.OpenForms.Cast(Of Form)().First(Function(f) f.Modal)
-                                    FindAll(Of ComboBox)(dialog).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = png
-                                    Press(dialog, "Save")
-                                End Sub)
-            Find(Of CButton)(frm, "CButton2").PerformClick()
-            Using img As Image = Image.FromFile(png)
-                Assert.Equal(Imaging.ImageFormat.Png.Guid, img.RawFormat.Guid)
-            End Using
-        Finally
-            If frm IsNot Nothing Then frm.Close()
-            grid.FindForm().Close()
-            IO.File.Delete(png)
-        End Try
+        SaveAs(png)
+        Find(Of CButton)(frm, "CButton2").PerformClick()
+        Using img As Image = Image.FromFile(png)
+            Assert.Equal(Imaging.ImageFormat.Png.Guid, img.RawFormat.Guid)
+        End Using
+        IO.File.Delete(png)
     End Sub
 
     ''' <summary>Job 23: the host gives frmChart2 a shown grid's rows and view.</summary>
@@ -195,26 +173,21 @@ Public Class PivotTests
     Public Sub PivotGrid_PutsChosenFieldsInAreas()
         Dim grid As CGridControl = ShowOrders()
         Dim frm As New frmChart2 With {.dtOri = DirectCast(grid.DataSource, DataTable), .grv = DirectCast(grid.MainView, GridView)}
-        Try
-            frm.Show()
-            Choose(frm, frm.dtConfig, "CARGO", "纵轴")
-            Choose(frm, frm.dtConfig, "DRIVER", "横轴")
-            Choose(frm, frm.dtConfig, "QTY", "数据")
-            Choose(frm, frm.dtConfig, "APPROVED", "筛选")
-            Choose(frm, frm.dtConfig, "BILL_NO")
-            Dim generate As Action = Sub() Find(Of CButton)(frm, "CButton1").PerformClick()
-            generate()
-            Dim pivot As PivotGridControl = Find(Of PivotGridControl)(frm, "PivotGridControl1")
-            Dim areas As Func(Of String()) = Function() pivot.Fields.Cast(Of PivotGridField)().Select(Function(f) f.Caption & ":" & f.FieldName & ":" & f.Area.ToString()).ToArray()
-            Assert.Equal({"单号:BILL_NO:FilterArea", "货物:CARGO:RowArea", "司机:DRIVER:ColumnArea", "数量:QTY:DataArea", "审核:APPROVED:FilterArea"}, areas())
+        frm.Show()
+        Choose(frm, frm.dtConfig, "CARGO", "纵轴")
+        Choose(frm, frm.dtConfig, "DRIVER", "横轴")
+        Choose(frm, frm.dtConfig, "QTY", "数据")
+        Choose(frm, frm.dtConfig, "APPROVED", "筛选")
+        Choose(frm, frm.dtConfig, "BILL_NO")
+        Dim generate As Action = Sub() Find(Of CButton)(frm, "CButton1").PerformClick()
+        generate()
+        Dim pivot As PivotGridControl = Find(Of PivotGridControl)(frm, "PivotGridControl1")
+        Dim areas As Func(Of String()) = Function() pivot.Fields.Cast(Of PivotGridField)().Select(Function(f) f.Caption & ":" & f.FieldName & ":" & f.Area.ToString()).ToArray()
+        Assert.Equal({"单号:BILL_NO:FilterArea", "货物:CARGO:RowArea", "司机:DRIVER:ColumnArea", "数量:QTY:DataArea", "审核:APPROVED:FilterArea"}, areas())
 
-            Choose(frm, frm.dtConfig, "BILL_NO")
-            generate()
-            Assert.Equal(4, areas().Length)
-        Finally
-            frm.Close()
-            grid.FindForm().Close()
-        End Try
+        Choose(frm, frm.dtConfig, "BILL_NO")
+        generate()
+        Assert.Equal(4, areas().Length)
     End Sub
 
 End Class
