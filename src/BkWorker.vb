@@ -46,7 +46,11 @@ Public Class BkWorker
             RaiseEvent BkWorkerToDo(m_Params)
             m_Controler.Invoke(CallBackInvoke, m_Params)
         Catch ex As Exception
-            '出错处理
+            '出错处理: the error is shown on the control's thread, unless that control is gone
+            If m_Controler.IsHandleCreated Then m_Controler.BeginInvoke(New MethodInvoker(Sub() MessageBox.Show(ex.Message)))
+        Finally
+            pFrm.Close()
+            pFrm.Dispose()
         End Try
     End Sub
 

@@ -40,11 +40,12 @@ Public Class BkWorkerNoDlg
     Private Sub BkWorker_ToDo()
         Try
             RaiseEvent BkWorkerToDo(m_Params)
-            ' This blocks until the callback has run on the UI thread. Any exception from either
-            ' handler is swallowed, and then BkWorkerInvoke is not raised.
+            ' This blocks until the callback has run on the UI thread. After an exception from either
+            ' handler BkWorkerInvoke is not raised, and the error is shown instead.
             m_Controler.Invoke(CallBackInvoke, m_Params)
         Catch ex As Exception
-            '出错处理
+            '出错处理: the error is shown on the control's thread, unless that control is gone
+            If m_Controler.IsHandleCreated Then m_Controler.BeginInvoke(New MethodInvoker(Sub() MessageBox.Show(ex.Message)))
         End Try
     End Sub
 

@@ -115,7 +115,7 @@ Public Class CGridControl
             frmChart.dsGrid = ds
             frmChart.Show()
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
 
     End Sub
@@ -623,7 +623,7 @@ Public Class CGridControl
             Next
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         Finally
             wd.Close()
             wd.Dispose()
@@ -675,7 +675,7 @@ Public Class CGridControl
                     Next
 
                 Catch ex As Exception
-
+                    MessageBox.Show(ex.Message)
                 Finally
                     wd.Close()
                     wd.Dispose()
@@ -702,7 +702,7 @@ Public Class CGridControl
                         End If
                     Next
                 Catch ex As Exception
-
+                    MessageBox.Show(ex.Message)
                 Finally
                     wd.Close()
                     wd.Dispose()
@@ -761,7 +761,7 @@ Public Class CGridControl
                     Next
 
                 Catch ex As Exception
-
+                    MessageBox.Show(ex.Message)
                 Finally
                     wd.Close()
                     wd.Dispose()
@@ -788,7 +788,7 @@ Public Class CGridControl
                     Next
 
                 Catch ex As Exception
-
+                    MessageBox.Show(ex.Message)
                 Finally
                     wd.Close()
                     wd.Dispose()
@@ -821,6 +821,7 @@ Public Class CGridControl
 
                     Next
                 Catch ex As Exception
+                    MessageBox.Show(ex.Message)
                 Finally
                     wd.Close()
                     wd.Dispose()
@@ -850,7 +851,7 @@ Public Class CGridControl
         For Each dr As DataRow In dv.ToTable().Rows
             If b_InArray(dr("COL_FIELD").ToString(), fieldList) Then
                 If Not getCellEditableByRowAndLockID(row, dr("COL_FIELD").ToString()) Then
-                    Exit Sub
+                    Continue For
                 End If
                 If dr("CALC_MATH").ToString() <> "" AndAlso dr("AUTO_FIELD").ToString() = "" Then
                     If row.RowState = data.DataRowState.Deleted Then
@@ -917,6 +918,7 @@ Public Class CGridControl
         rstream = httpResp.GetResponseStream()
         reader = New IO.StreamReader(rstream)
         htmls = reader.ReadToEnd()
+        httpResp.Close()
         Dim jsonSerializer As New System.Web.Script.Serialization.JavaScriptSerializer
         Dim dcRet As Dictionary(Of String, Object) = jsonSerializer.DeserializeObject(htmls)
         rstream.Close()
@@ -959,6 +961,7 @@ Public Class CGridControl
             rstream = httpResp.GetResponseStream()
             reader = New IO.StreamReader(rstream)
             htmls = reader.ReadToEnd()
+            httpResp.Close()
             Dim jsonSerializer As New System.Web.Script.Serialization.JavaScriptSerializer
             Dim dcRet As Dictionary(Of String, Object) = jsonSerializer.DeserializeObject(htmls)
             rstream.Close()
@@ -2120,7 +2123,7 @@ Public Class CGridControl
                     End If
                 Next
                 If rptval = "" Then
-                    Exit For
+                    Continue For
                 End If
                 Dim i1 As Integer = 0
                 For Each dr2 As DataRow In dt.Rows
@@ -2149,7 +2152,7 @@ Public Class CGridControl
                 End If
             Next
         Catch ex As Exception
-
+            Return ex.Message
         Finally
             wd.Close()
             wd.Dispose()

@@ -13,10 +13,10 @@ Public Class CTextEdit
     Protected Overrides Sub OnKeyDown(ByVal e As System.Windows.Forms.KeyEventArgs)
         If e.KeyCode = Windows.Forms.Keys.Back Then
             If Not Me.Properties.ReadOnly Then
-                ' Backspace on a one-character text or a fully selected text sets DBNull, not
-                ' an empty string. Read-only editors keep their value, and the base handler
-                ' always runs.
-                If Me.Text.Length = 1 OrElse Me.SelectionLength = Me.Text.Length Then
+                ' Backspace that deletes the only character (the caret after it) or a fully
+                ' selected text sets DBNull, not an empty string. Read-only editors keep their
+                ' value, and the base handler always runs.
+                If (Me.Text.Length = 1 AndAlso Me.SelectionStart = 1) OrElse Me.SelectionLength = Me.Text.Length Then
                     Me.EditValue = DBNull.Value
                 End If
             End If

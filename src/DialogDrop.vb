@@ -38,7 +38,7 @@ Public Class DialogDrop
                     Me.edtComboBox.Properties.TextEditStyle = DevExpress.XtraEditors.Controls.TextEditStyles.DisableTextEditor
                 End If
             Catch ex As Exception
-
+                MessageBox.Show(ex.Message)
             End Try
         ElseIf dropCode2 <> "" Then
             Try
@@ -57,7 +57,7 @@ Public Class DialogDrop
                     Me.edtComboBox.Properties.TextEditStyle = DevExpress.XtraEditors.Controls.TextEditStyles.DisableTextEditor
                 End If
             Catch ex As Exception
-
+                MessageBox.Show(ex.Message)
             End Try
         End If
 

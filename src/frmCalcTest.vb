@@ -20,6 +20,8 @@ Public Class frmCalcTest
             Me.edtRes.Text = "包含truncate"
         ElseIf edtSql.Text.ToUpper.Contains("DELETE") Then
             Me.edtRes.Text = "包含delete"
+        ElseIf Not edtSql.Text.Trim.ToUpper.StartsWith("SELECT") OrElse System.Text.RegularExpressions.Regex.Replace(edtSql.Text, "'[^']*'", "").Trim.TrimEnd(";"c).Contains(";") Then
+            Me.edtRes.Text = "只能执行单条select语句"
         Else
             Try
                 Me.edtRes.Text = UIProxy.GetSingleValBySQL(edtSql.Text)

@@ -145,9 +145,9 @@ Public Class frmChart
                 For Each row2 As DataRow In dtSrc.Rows
                     Dim wh As String = " 1=1 "
                     For Each col3 As DataColumn In dtx.Columns
-                        ' A DBNull group value prints as "", so that group is matched with "is
-                        ' null" rather than an equality test.
-                        If row2(col3.Caption).ToString = "" Then
+                        ' A DBNull group value is matched with "is null", any other value (also
+                        ' "") with an equality test.
+                        If IsDBNull(row2(col3.Caption)) Then
                             wh += " AND " + col3.Caption + " is null "
                         Else
                             ' Single quotes are doubled so that values containing a quote keep the
@@ -176,7 +176,7 @@ Public Class frmChart
                 For Each row2 As DataRow In dtSrc.Rows
                     Dim wh As String = " 1=1 "
                     For Each col3 As DataColumn In dtx.Columns
-                        If row2(col3.Caption).ToString = "" Then
+                        If IsDBNull(row2(col3.Caption)) Then
                             wh += " AND " + col3.Caption + " is null "
                         Else
                             wh += " AND " + col3.Caption + "='" + row2(col3.Caption).ToString.Replace("'", "''") + "'"
@@ -205,7 +205,7 @@ Public Class frmChart
 
                     Dim wh As String = " 1=1 "
                     For Each col3 As DataColumn In dtx.Columns
-                        If row2(col3.Caption).ToString = "" Then
+                        If IsDBNull(row2(col3.Caption)) Then
                             wh += " AND " + col3.Caption + " is null "
                         Else
                             wh += " AND " + col3.Caption + "='" + row2(col3.Caption).ToString.Replace("'", "''") + "'"

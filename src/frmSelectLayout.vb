@@ -18,7 +18,7 @@ Public Class frmSelectLayout
         For Each itemStr As String In fileArray
             ' The file name is the text after the last "/".
             Dim tempstr As String = itemStr.Split("/")(itemStr.Split("/").Length - 1)
-            Dim flag As Boolean = tempstr.EndsWith(bizType & ".xml") AndAlso tempstr.StartsWith(userName)
+            Dim flag As Boolean = tempstr.EndsWith(bizType & ".xml") AndAlso tempstr.StartsWith(userName & "_")
             If (flag) Then
                 ' The plain user_bizType file is skipped, so only named layouts appear.
                 If tempstr = userName & "_" & bizType & ".xml" Then Continue For

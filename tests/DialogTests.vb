@@ -163,6 +163,15 @@ Public Class DialogTests
                                                       sql.Text = "Truncate table T_ORDER"
                                                       Press(f, "执行")
                                                       Assert.Equal("包含truncate", res.Text)
+                                                      ' Only one SELECT runs; a ";" inside a quoted value or at the end is no second statement.
+                                                      For Each s As String In {"UPDATE T_ORDER SET QTY = 0", "SELECT 1; UPDATE T_ORDER SET QTY = 0"}
+                                                          sql.Text = s
+                                                          Press(f, "执行")
+                                                          Assert.Equal("只能执行单条select语句", res.Text)
+                                                      Next
+                                                      sql.Text = " select 'a;b';"
+                                                      Press(f, "执行")
+                                                      Assert.Equal("a;b", res.Text)
                                                       sql.Text = "SELECT NO_SUCH FROM T_ORDER"
                                                       Press(f, "执行")
                                                       Assert.NotEqual("", res.Text)
@@ -170,6 +179,7 @@ Public Class DialogTests
                                                   End Sub))
             Assert.True(t.b_end)
             Assert.Equal("2", TMS.GUI.LogixConnector.UIProxy.GetSingleValBySQL("SELECT COUNT(*) FROM T_ORDER"))
+            Assert.Equal("14", TMS.GUI.LogixConnector.UIProxy.GetSingleValBySQL("SELECT SUM(QTY) FROM T_ORDER"))
         End Using
     End Sub
 

@@ -48,6 +48,7 @@ Public Class EditorTests
     Public Sub Backspace_ClearsTextAndLookupEditorsToDBNull_UnlessReadOnly()
         Dim text As New CTextEdit, lookup As New CLookupEdit
         text.Text = "A"
+        text.SelectionStart = 1
         PressKey(text, Keys.Back)
         Assert.Equal(DBNull.Value, text.EditValue)
         text.Text = "AB"

@@ -94,8 +94,12 @@ Public Class GridCalcTests
     End Sub
 
     <Fact>
-    Public Sub DoCalcSelectedRows_AndDoCalcAllRows_WithoutDialog()
-        Dim grid As CGridControl = GridWithZeroAmounts()
+    Public Sub DoCalcSelectedRows_AndDoCalcAllRows_WithoutDialog_SkippingOnlyLockedFields()
+        NewDatabase()
+        Exec("UPDATE T_ORDER SET AMOUNT = 0")
+        ' QTY, calculated first, is locked in the approved row 1; its AMOUNT is calculated still.
+        Exec("UPDATE GRID_CAR SET CALC_MATH='[单价]*2', MATH_SEQ=0 WHERE COL_FIELD='QTY'")
+        Dim grid As CGridControl = ShowGrid()
         SelectCells(grid, 1, "CARGO")
         grid.DoCalcSelectedRows()
         Assert.Equal({0D, 10D}, Amounts(grid))

@@ -213,6 +213,8 @@ Public Class GridConfigTests
         ' An edited row is not its own duplicate in the database.
         Assert.True(EditCell(grid, 0, "PRICE", "6"))
         Assert.Equal("", grid.CheckRptData("ORDER_ID"))
+        ' A check that cannot run says why, and is not read as no duplicates.
+        Assert.Contains("NO_SUCH", grid.CheckRptData("NO_SUCH"))
         Dim r As DataRow = dt.NewRow()
         r("ORDER_ID") = 3
         r("BILL_NO") = "B001"

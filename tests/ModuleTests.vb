@@ -111,14 +111,41 @@ Public Class ModuleTests
             AddHandler w2.BkWorkerInvoke, Sub(p) done.Add({Threading.Thread.CurrentThread.ManagedThreadId, p})
             w1.Start()
             w2.Start()
-            Dim limit As DateTime = DateTime.Now.AddSeconds(20)
-            While done.Count < 2 AndAlso DateTime.Now < limit
-                Application.DoEvents()
-                Threading.Thread.Sleep(10)
-            End While
+            WaitFor(Function() done.Count = 2)
             Assert.Equal(2, done.Count)
             Assert.All(done, Sub(d) Assert.Equal(ui, d(0)))
             Assert.All(done, Sub(d) Assert.True(TypeOf d(1) Is Integer AndAlso d(1) <> ui))
+        End Using
+    End Sub
+
+    ''' <summary>Lets the UI thread run until the condition holds, for 20 seconds at most.</summary>
+    Private Shared Sub WaitFor(ByVal condition As Func(Of Boolean))
+        Dim limit As DateTime = DateTime.Now.AddSeconds(20)
+        While Not condition() AndAlso DateTime.Now < limit
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+    End Sub
+
+    <Fact>
+    Public Sub BackgroundWork_ThatFails_ShowsItsErrorInsteadOfReporting()
+        Using f As New Form
+            f.Show()
+            Dim reported As Boolean = False
+            Dim w1 As New BkWorker(f), w2 As New BkWorkerNoDlg(f)
+            AddHandler w1.BkWorkerToDo, Sub(ByRef p As Object) Throw New InvalidOperationException("加载失败")
+            AddHandler w2.BkWorkerToDo, Sub(ByRef p As Object) Throw New InvalidOperationException("加载失败")
+            AddHandler w1.BkWorkerInvoke, Sub(p) reported = True
+            AddHandler w2.BkWorkerInvoke, Sub(p) reported = True
+            Dim shown As New List(Of String)
+            For Each start As Action In New Action() {AddressOf w1.Start, AddressOf w2.Start}
+                Dim texts As List(Of String) = AnswerBox()
+                start()
+                WaitFor(Function() texts.Count = 1)
+                shown.AddRange(texts)
+            Next
+            Assert.Equal({"加载失败", "加载失败"}, shown)
+            Assert.False(reported)
         End Using
     End Sub
 

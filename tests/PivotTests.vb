@@ -89,13 +89,13 @@ Public Class PivotTests
     ''' </summary>
     <Fact>
     Public Sub PivotChart_GroupsByEveryTickedField_EmptyAndQuotedValues_ClearsWithoutAggregate()
-        Dim grid As CGridControl = ShowOrders(",(4,'B004',NULL,'O''Neil',7,1,7,NULL,NULL,'张三')")
+        Dim grid As CGridControl = ShowOrders(",(4,'B004',NULL,'O''Neil',7,1,7,NULL,NULL,'张三'),(5,'B005','','赵六',3,1,3,NULL,NULL,'张三')")
         Dim frm As frmChart = OpenChart(grid)
         Choose(frm, frm.dtConfig, "CARGO")
         Choose(frm, frm.dtConfig, "DRIVER", "分组")
         Choose(frm, frm.dtConfig, "QTY", "求和")
         Find(Of CButton)(frm, "CButton1").PerformClick()
-        Assert.Equal({"MY_COL=煤炭_王五 QTY=20", "MY_COL=钢材_王五 QTY=10", "MY_COL=_O'Neil QTY=7", "MY_COL=煤炭_李四 QTY=4"}, ListRows(frm, "MY_COL", "QTY"))
+        Assert.Equal({"MY_COL=煤炭_王五 QTY=20", "MY_COL=钢材_王五 QTY=10", "MY_COL=_O'Neil QTY=7", "MY_COL=煤炭_李四 QTY=4", "MY_COL=_赵六 QTY=3"}, ListRows(frm, "MY_COL", "QTY"))
 
         Choose(frm, frm.dtConfig, "QTY")
         Find(Of CButton)(frm, "CButton1").PerformClick()

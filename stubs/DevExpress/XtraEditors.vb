@@ -230,6 +230,14 @@ Namespace DevExpress.XtraEditors
                 DirectCast(Inner, TextBox).SelectionLength = value
             End Set
         End Property
+        Public Property SelectionStart As Integer
+            Get
+                Return DirectCast(Inner, TextBox).SelectionStart
+            End Get
+            Set(value As Integer)
+                DirectCast(Inner, TextBox).SelectionStart = value
+            End Set
+        End Property
     End Class
 
     Public Class MemoEdit
