@@ -152,29 +152,21 @@ Public Class DialogTests
                                                       Dim sql As CMemoEdit = Find(Of CMemoEdit)(f, "edtSql")
                                                       Dim res As CTextEdit = Find(Of CTextEdit)(f, "edtRes")
                                                       Assert.Equal(sql.ClientSize, FindAll(Of TextBox)(sql)(0).Size)
-                                                      sql.Text = "SELECT SUM(QTY) FROM T_ORDER"
-                                                      Press(f, "执行")
-                                                      Assert.Equal("14", res.Text)
+                                                      Dim run As Func(Of String, String) = Function(s)
+                                                                                                sql.Text = s
+                                                                                                Press(f, "执行")
+                                                                                                Return res.Text
+                                                                                            End Function
+                                                      Assert.Equal("14", run("SELECT SUM(QTY) FROM T_ORDER"))
                                                       Press(f, "复制")
                                                       Assert.Equal(sql.Text, Clipboard.GetText())
-                                                      sql.Text = "delete from T_ORDER"
-                                                      Press(f, "执行")
-                                                      Assert.Equal("包含delete", res.Text)
-                                                      sql.Text = "Truncate table T_ORDER"
-                                                      Press(f, "执行")
-                                                      Assert.Equal("包含truncate", res.Text)
+                                                      Assert.Equal("包含delete", run("delete from T_ORDER"))
+                                                      Assert.Equal("包含truncate", run("Truncate table T_ORDER"))
                                                       ' Only one SELECT runs; a ";" inside a quoted value or at the end is no second statement.
-                                                      For Each s As String In {"UPDATE T_ORDER SET QTY = 0", "SELECT 1; UPDATE T_ORDER SET QTY = 0"}
-                                                          sql.Text = s
-                                                          Press(f, "执行")
-                                                          Assert.Equal("只能执行单条select语句", res.Text)
-                                                      Next
-                                                      sql.Text = " select 'a;b';"
-                                                      Press(f, "执行")
-                                                      Assert.Equal("a;b", res.Text)
-                                                      sql.Text = "SELECT NO_SUCH FROM T_ORDER"
-                                                      Press(f, "执行")
-                                                      Assert.NotEqual("", res.Text)
+                                                      Assert.Equal("只能执行单条select语句", run("UPDATE T_ORDER SET QTY = 0"))
+                                                      Assert.Equal("只能执行单条select语句", run("SELECT 1; UPDATE T_ORDER SET QTY = 0"))
+                                                      Assert.Equal("a;b", run(" select 'a;b';"))
+                                                      Assert.NotEqual("", run("SELECT NO_SUCH FROM T_ORDER"))
                                                       Press(f, "中断调试")
                                                   End Sub))
             Assert.True(t.b_end)

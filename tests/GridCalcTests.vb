@@ -12,10 +12,13 @@ Public Class GridCalcTests
         Return {Row(grid, 0)("AMOUNT"), Row(grid, 1)("AMOUNT")}
     End Function
 
-    ''' <summary>A grid whose AMOUNT cells are all 0, so a calculation shows where it ran.</summary>
-    Private Shared Function GridWithZeroAmounts() As CGridControl
+    ''' <summary>
+    ''' A grid whose AMOUNT cells are all 0, so a calculation shows where it ran; moreSql changes
+    ''' the data or configuration before the grid is shown.
+    ''' </summary>
+    Private Shared Function GridWithZeroAmounts(Optional ByVal moreSql As String = "") As CGridControl
         NewDatabase()
-        Exec("UPDATE T_ORDER SET AMOUNT = 0")
+        Exec("UPDATE T_ORDER SET AMOUNT = 0;" & moreSql)
         Return ShowGrid()
     End Function
 
@@ -95,11 +98,8 @@ Public Class GridCalcTests
 
     <Fact>
     Public Sub DoCalcSelectedRows_AndDoCalcAllRows_WithoutDialog_SkippingOnlyLockedFields()
-        NewDatabase()
-        Exec("UPDATE T_ORDER SET AMOUNT = 0")
         ' QTY, calculated first, is locked in the approved row 1; its AMOUNT is calculated still.
-        Exec("UPDATE GRID_CAR SET CALC_MATH='[单价]*2', MATH_SEQ=0 WHERE COL_FIELD='QTY'")
-        Dim grid As CGridControl = ShowGrid()
+        Dim grid As CGridControl = GridWithZeroAmounts("UPDATE GRID_CAR SET CALC_MATH='[单价]*2', MATH_SEQ=0 WHERE COL_FIELD='QTY'")
         SelectCells(grid, 1, "CARGO")
         grid.DoCalcSelectedRows()
         Assert.Equal({0D, 10D}, Amounts(grid))
