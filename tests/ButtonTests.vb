@@ -3,7 +3,7 @@ Imports TMS.Model
 Imports Xunit
 
 ''' <summary>
-''' Job 1: the action buttons.
+''' The action buttons.
 ''' </summary>
 Public Class ButtonTests
 

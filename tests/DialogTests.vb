@@ -3,7 +3,7 @@ Imports TMS.GUI.Control
 Imports Xunit
 
 ''' <summary>
-''' Jobs 8 to 12: the small dialogs, the code-table list, named layouts, the calc SQL test window
+''' The small dialogs, the code-table list, named layouts, the calc SQL test window
 ''' and the column choosers.
 ''' </summary>
 Public Class DialogTests

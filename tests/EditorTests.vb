@@ -5,7 +5,7 @@ Imports TMS.GUI.Control
 Imports Xunit
 
 ''' <summary>
-''' Job 2: the editors in the house style.
+''' The editors in the house style.
 ''' </summary>
 Public Class EditorTests
 

@@ -34,7 +34,7 @@ Public NotInheritable Class GpsServerFixture
     End Sub
 End Class
 
-''' <summary>Job 26: the grid's GPS helpers against the stand-in answering from gps-data.txt.</summary>
+''' <summary>The grid's GPS helpers against the stand-in answering from gps-data.txt.</summary>
 Public Class GpsTests
     Implements IClassFixture(Of GpsServerFixture)
 

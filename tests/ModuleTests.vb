@@ -5,7 +5,7 @@ Imports TMS.Model
 Imports Xunit
 
 ''' <summary>
-''' Jobs 3 to 6: field binding, read-only switching, the module's host events, background work.
+''' Field binding, read-only switching, the module's host events, background work.
 ''' </summary>
 Public Class ModuleTests
 

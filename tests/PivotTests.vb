@@ -7,7 +7,7 @@ Imports TMS.GUI.Control
 Imports Xunit
 
 ''' <summary>
-''' Job 22, the data pivot chart the grid's menu opens, and job 23, the pivot grid: fields chosen
+''' The data pivot chart the grid's menu opens, and the pivot grid: fields chosen
 ''' in the form's field list as a user does.
 ''' </summary>
 Public Class PivotTests
@@ -168,7 +168,7 @@ Public Class PivotTests
         IO.File.Delete(png)
     End Sub
 
-    ''' <summary>Job 23: the host gives frmChart2 a shown grid's rows and view.</summary>
+    ''' <summary>The host gives frmChart2 a shown grid's rows and view.</summary>
     <Fact>
     Public Sub PivotGrid_PutsChosenFieldsInAreas()
         Dim grid As CGridControl = ShowOrders()
