@@ -1,5 +1,4 @@
 Imports System.ComponentModel
-Imports DevExpress.XtraEditors.Repository
 
 Public Class CComboBoxEdit
 
@@ -34,10 +33,9 @@ Public Class CComboBoxEdit
         End If
     End Sub
     Private Sub readonlyEvent(sender As Object, e As EventArgs) Handles Me.PropertiesChanged
-        ' ComboBoxEdit properties derive from RepositoryItemButtonEdit, so this cast holds. Only
-        ' the first button is toggled.
-        If CType(Properties, RepositoryItemButtonEdit).Buttons.Count > 0 Then '设置readonly属性的时候,隐藏下拉按钮
-            CType(Properties, RepositoryItemButtonEdit).Buttons(0).Visible = Not Properties.ReadOnly
+        ' Only the first button is toggled.
+        If Properties.Buttons.Count > 0 Then '设置readonly属性的时候,隐藏下拉按钮
+            Properties.Buttons(0).Visible = Not Properties.ReadOnly
         End If
     End Sub
     ''' <summary>

@@ -1,5 +1,4 @@
 Imports DevExpress.XtraEditors
-Imports DevExpress.XtraEditors.Repository
 
 ''' <summary>
 ''' 日期时间选择器
@@ -27,8 +26,8 @@ Public Class CDateEdit : Inherits DateEdit
 
     End Sub
     Private Sub readonlyEvent(sender As Object, e As EventArgs) Handles Me.PropertiesChanged
-        If CType(Properties, RepositoryItemButtonEdit).Buttons.Count > 0 Then '设置readonly属性的时候,隐藏下拉按钮
-            CType(Properties, RepositoryItemButtonEdit).Buttons(0).Visible = Not Properties.ReadOnly
+        If Properties.Buttons.Count > 0 Then '设置readonly属性的时候,隐藏下拉按钮
+            Properties.Buttons(0).Visible = Not Properties.ReadOnly
         End If
     End Sub
     Protected Overrides Sub OnCreateControl()

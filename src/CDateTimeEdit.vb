@@ -1,5 +1,3 @@
-Imports DevExpress.XtraEditors.Repository
-
 Public Class CDateTimeEdit
 
     ''' <summary>
@@ -22,8 +20,8 @@ Public Class CDateTimeEdit
 
     End Sub
     Private Sub readonlyEvent(sender As Object, e As EventArgs) Handles Me.PropertiesChanged
-        If CType(Properties, RepositoryItemButtonEdit).Buttons.Count > 0 Then '设置readonly属性的时候,隐藏下拉按钮
-            CType(Properties, RepositoryItemButtonEdit).Buttons(0).Visible = Not Properties.ReadOnly
+        If Properties.Buttons.Count > 0 Then '设置readonly属性的时候,隐藏下拉按钮
+            Properties.Buttons(0).Visible = Not Properties.ReadOnly
         End If
     End Sub
     Protected Overrides Sub OnCreateControl()

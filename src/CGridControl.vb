@@ -38,8 +38,8 @@ Public Class CGridControl
     Private _biz_table As String = ""
     Public MathDt As DataTable
     Private Sub KeyEnter()
-        keybd_event(CType(&HD, Byte), CType(0, Byte), 0, 0)
-        keybd_event(CType(&HD, Byte), CType(0, Byte), &H2, 0)
+        keybd_event(Keys.Enter, 0, 0, 0)
+        keybd_event(Keys.Enter, 0, &H2, 0)
     End Sub
     Private Sub copyValue(ByVal sender As Object, ByVal e As System.EventArgs)
         Clipboard.Clear()

@@ -20,7 +20,7 @@ Public Class frmChart
     Private Sub InitControl()
         ' One config row per column of grv, unselected and with an empty type. An empty type is
         ' treated as a grouping at runChart.
-        For Each col As GridColumn In CType(grv.Columns, System.Collections.IEnumerable)
+        For Each col As GridColumn In grv.Columns
             Dim row As DataRow = dtConfig.NewRow()
             row("B_SEL") = 0
             row("FNAME") = col.Caption
@@ -249,7 +249,7 @@ Public Class frmChart
     End Sub
     Private Function getCaptionByField(ByVal field As String) As String
         Try
-            For Each column As GridColumn In CType(grv.Columns, System.Collections.IEnumerable)
+            For Each column As GridColumn In grv.Columns
                 If column.FieldName = field Then
                     Return column.Caption
                 End If
@@ -293,7 +293,7 @@ Public Class frmChart
     Private Sub CCheckEdit3_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chk10.CheckedChanged
         ' Showing the others only applies while top-N is on.
         chkSHowOthers.Enabled = chk10.Checked
-        For Each s As Series In CType(chartData.Series, System.Collections.IEnumerable)
+        For Each s As Series In chartData.Series
             s.TopNOptions.Enabled = chk10.Checked
             ' Ten matches the 只显示前10项 caption.
             s.TopNOptions.Count = 10
@@ -303,7 +303,7 @@ Public Class frmChart
     End Sub
 
     Private Sub chkSHowOthers_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkSHowOthers.CheckedChanged
-        For Each s As Series In CType(chartData.Series, System.Collections.IEnumerable)
+        For Each s As Series In chartData.Series
             s.TopNOptions.ShowOthers = chkSHowOthers.Checked
             s.TopNOptions.Count = 10
             s.TopNOptions.OthersArgument = "其他"
