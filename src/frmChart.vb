@@ -282,7 +282,7 @@ Public Class frmChart
 
     End Sub
 
-    Private Sub CCheckEdit2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkZoom.CheckedChanged
+    Private Sub chkZoom_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkZoom.CheckedChanged
         If TypeOf chartData.Diagram Is XYDiagram Then
             CType(chartData.Diagram, XYDiagram).EnableAxisXZooming = chkZoom.Checked
         End If
@@ -290,7 +290,7 @@ Public Class frmChart
     End Sub
 
 
-    Private Sub CCheckEdit3_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chk10.CheckedChanged
+    Private Sub chk10_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chk10.CheckedChanged
         ' Showing the others only applies while top-N is on.
         chkSHowOthers.Enabled = chk10.Checked
         For Each s As Series In chartData.Series

@@ -12,7 +12,7 @@ Public Class frmChart2
     ''' InitConfig must run first: InitControl adds rows using the columns it creates. Any dtConfig
     ''' set by the caller is replaced here.
     ''' </summary>
-    Private Sub frmChart_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmChart2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         InitConfig()
         InitControl()
     End Sub
