@@ -89,8 +89,7 @@ Public Class CButton
                         Me.ButtonStyle = DevExpress.XtraEditors.Controls.BorderStyles.HotFlat
                     Case buttonColor.黄色
                         Me.ForeColor = Color.Black
-                        Dim yellowColor = Color.Gold
-                        Me.Appearance.BackColor = yellowColor
+                        Me.Appearance.BackColor = Color.Gold
                         Me.Appearance.BorderColor = Color.FromArgb(68, 68, 68)
                         Me.ButtonStyle = DevExpress.XtraEditors.Controls.BorderStyles.HotFlat
                     Case buttonColor.黑色

@@ -43,9 +43,7 @@ Public Class CGridControl
     End Sub
     Private Sub copyValue(ByVal sender As Object, ByVal e As System.EventArgs)
         Clipboard.Clear()
-        If DirectCast(MainView, GridView).FocusedValue Is Nothing Then
-
-        Else
+        If DirectCast(MainView, GridView).FocusedValue IsNot Nothing Then
             Dim str As String = DirectCast(MainView, GridView).FocusedValue.ToString()
             If str <> "" Then
                 Clipboard.SetText(str)
@@ -75,8 +73,6 @@ Public Class CGridControl
         myO.Columns.StoreLayout = True
         If IO.File.Exists(Application.StartupPath + "/Layout/" + UserInfo.userName + "_" + BizType + ".xml") Then
             MainView.RestoreLayoutFromXml(Application.StartupPath + "/Layout/" + UserInfo.userName + "_" + BizType + ".xml", myO)
-        Else
-
         End If
     End Sub
     Private Sub DeleteLayout(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -84,10 +80,9 @@ Public Class CGridControl
             IO.Directory.CreateDirectory(Application.StartupPath + "/Layout/")
         End If
         Dim sPath As String = Application.StartupPath + "/Layout/" + UserInfo.userName + "_" + BizType + ".xml"
-        If IO.File.Exists(Application.StartupPath + "/Layout/" + UserInfo.userName + "_" + BizType + ".xml") Then
-            IO.File.Delete(Application.StartupPath + "/Layout/" + UserInfo.userName + "_" + BizType + ".xml")
+        If IO.File.Exists(sPath) Then
+            IO.File.Delete(sPath)
             MessageBox.Show("已删除个性化布局，重新打开本模块会加载默认布局")
-        Else
         End If
     End Sub
 
@@ -194,8 +189,6 @@ Public Class CGridControl
             If IO.File.Exists(Application.StartupPath + "/Layout/" + UserInfo.userName + "_" + frm.lbcList.SelectedItem.ToString() + "_" + BizType + ".xml") Then
                 ZDYname = frm.lbcList.SelectedItem.ToString()
                 MainView.RestoreLayoutFromXml(Application.StartupPath + "/Layout/" + UserInfo.userName + "_" + frm.lbcList.SelectedItem.ToString() + "_" + BizType + ".xml", myO)
-            Else
-
             End If
 
         End If
@@ -898,7 +891,6 @@ Public Class CGridControl
         Next
     End Sub
     Public Function getMonthMeters(ByVal month As String, ByVal carid As String) As String
-        Dim r As String = ""
         Dim dayCount As Integer
         Dim yearNum As Integer
         yearNum = month.Split("-")(0)
@@ -929,8 +921,7 @@ Public Class CGridControl
             If o.Length < 1 Then
                 Return ""
             Else
-                r = dcRet("data")(0)("mileage").ToString()
-                Return r
+                Return dcRet("data")(0)("mileage").ToString()
             End If
         End If
 
@@ -939,8 +930,7 @@ Public Class CGridControl
     Public dtGPS As DataTable
     Public Function getCarID(ByVal truckNo As String) As String
         Try
-            Dim t As String = dtGPS.Select("NAME='" + truckNo + "'")(0)("CAR_ID").ToString()
-            Return t
+            Return dtGPS.Select("NAME='" + truckNo + "'")(0)("CAR_ID").ToString()
         Catch ex As Exception
             Return ""
         End Try
@@ -1016,17 +1006,14 @@ Public Class CGridControl
             End If
             If dr("CALC_SQL").ToString() <> "" Then
 
-                If dr("B_AUTO_SQL").ToString() = "1" AndAlso (dr("AUTO_FIELD").ToString() = "" OrElse dr("AUTO_FIELD").ToString() = fieldName) Then
-
-                Else
+                If Not (dr("B_AUTO_SQL").ToString() = "1" AndAlso (dr("AUTO_FIELD").ToString() = "" OrElse dr("AUTO_FIELD").ToString() = fieldName)) Then
                     Continue For
                 End If
                 If row.RowState = data.DataRowState.Deleted Then
                     Continue For
                 End If
                 Dim str As String = ReplaceSQLValues(dr("CALC_SQL").ToString(), row)
-                Dim result As String = ""
-                result = UIProxy.GetSingleValBySQL(str)
+                Dim result As String = UIProxy.GetSingleValBySQL(str)
                 If result = "" Then
                     row.Item(dr("COL_FIELD").ToString()) = System.DBNull.Value
                 Else
@@ -1067,8 +1054,7 @@ Public Class CGridControl
     End Function
     Public Function Eval(ByVal str As String) As Object
         Try
-            Dim d As DataTable = New DataTable()
-            Return d.Compute(str, "")
+            Return New DataTable().Compute(str, "")
         Catch ex As Exception
             Return DBNull.Value
         End Try
@@ -1110,13 +1096,11 @@ Public Class CGridControl
         cms.Items.Add(t1)
     End Sub
     Private Sub AddZdyLayoutMenu(ByRef cms As ContextMenuStrip)
-        Dim t3 As New ToolStripSeparator
-        cms.Items.Add(t3)
+        cms.Items.Add(New ToolStripSeparator)
         Dim t2 As New ToolStripMenuItem("自定义布局")
         t2.DropDownItems.Add("读取我的自定义布局")
         AddHandler t2.DropDownItems(0).Click, AddressOf readZDYlayout
-        Dim t4 As New ToolStripSeparator
-        t2.DropDownItems.Add(t4)
+        t2.DropDownItems.Add(New ToolStripSeparator)
         t2.DropDownItems.Add("更改列名")
         AddHandler t2.DropDownItems(2).Click, AddressOf colRename
         t2.DropDownItems.Add("重置列名")
@@ -1186,8 +1170,7 @@ Public Class CGridControl
         AddHandler cms.Closed, AddressOf cmsClose
         AddHandler DirectCast(MainView, GridView).ValidatingEditor, AddressOf ValidateRow1
         If DirectCast(MainView, GridView).OptionsBehavior.Editable AndAlso BizType <> "" Then
-            Dim sp_0 As New ToolStripSeparator
-            cms.Items.Add(sp_0)
+            cms.Items.Add(New ToolStripSeparator)
             cms.Items.Add("快捷计算", My.Resources.calc)
             AddHandler cms.Items(cms.Items.Count - 1).Click, AddressOf DoCalc
             cms.Items.Add("批量录入", My.Resources.Edit2)
@@ -1195,12 +1178,10 @@ Public Class CGridControl
         End If
 
         If BizType <> "" Then
-            Dim sp_05 As New ToolStripSeparator
-            cms.Items.Add(sp_05)
+            cms.Items.Add(New ToolStripSeparator)
             cms.Items.Add("数据透视", My.Resources.柱状图)
             AddHandler cms.Items(cms.Items.Count - 1).Click, AddressOf goChart
-            Dim sp_1 As New ToolStripSeparator
-            cms.Items.Add(sp_1)
+            cms.Items.Add(New ToolStripSeparator)
             Dim t1 As New ToolStripMenuItem("列固定", My.Resources.固定_固定)
             t1.DropDownItems.Add("固定在左侧", My.Resources.固定左边)
             AddHandler t1.DropDownItems(0).Click, AddressOf setLeft
@@ -1434,7 +1415,6 @@ Public Class CGridControl
                         gCol.ShowInGroupColumnFooter = col
                         grv.GroupSummary.Add(gCol)
                     End If
-                ElseIf dr.Item("COL_FOOT").ToString().Trim() = "" Then
                 End If
                 If dr.Item("COL_FOOT_FORMAT").ToString() <> "" AndAlso dr.Item("COL_FOOT_FORMAT").ToString().Contains("{0}") Then
                     col.SummaryItem.DisplayFormat = dr.Item("COL_FOOT_FORMAT").ToString()
@@ -1605,9 +1585,7 @@ Public Class CGridControl
             Else
                 For Each dc As DevExpress.XtraGrid.Views.Base.GridCell In dcs
                     If getCellEditable(DirectCast(MainView, GridView).GetDataRow(dc.RowHandle), dc) Then
-                        If DirectCast(MainView, GridView).Columns(dc.Column.FieldName).ColumnType.Name = "DateTime" Then
-
-                        Else
+                        If DirectCast(MainView, GridView).Columns(dc.Column.FieldName).ColumnType.Name <> "DateTime" Then
                             DirectCast(MainView, GridView).SetRowCellValue(dc.RowHandle, dc.Column.FieldName, Clipboard.GetText().Trim())
                         End If
                     End If
@@ -1647,35 +1625,24 @@ Public Class CGridControl
 
     End Sub
     Private Function getFocusedEditable() As Boolean
-        Dim b_foc As Boolean = GetRowEditable(DirectCast(MainView, GridView).GetFocusedDataRow())
-        If Not b_foc Then
+        If Not GetRowEditable(DirectCast(MainView, GridView).GetFocusedDataRow()) Then
             Return False
         End If
         Dim col As GridColumn = DirectCast(MainView, GridView).FocusedColumn
-        If checkColEditable(col.FieldName) AndAlso checkRowCellEditableByLOCK(col.FieldName, DirectCast(MainView, GridView).FocusedRowHandle) Then
-            Return True
-        Else
-            Return False
-        End If
+        Return checkColEditable(col.FieldName) AndAlso checkRowCellEditableByLOCK(col.FieldName, DirectCast(MainView, GridView).FocusedRowHandle)
     End Function
     Private Function getCellEditable(ByVal row As DataRow, ByVal cell As DevExpress.XtraGrid.Views.Base.GridCell) As Boolean
-        Dim b_row As Boolean = GetRowEditable(row)
-        If Not b_row Then
+        If Not GetRowEditable(row) Then
             Return False
         End If
         If cell Is Nothing Then
             Return False
         End If
 
-        If checkColEditable(cell.Column.FieldName) AndAlso checkRowCellEditableByLOCK(cell.Column.FieldName, cell.RowHandle) Then
-            Return True
-        Else
-            Return False
-        End If
+        Return checkColEditable(cell.Column.FieldName) AndAlso checkRowCellEditableByLOCK(cell.Column.FieldName, cell.RowHandle)
     End Function
     Private Function getCellEditableByRowAndLockID(ByVal row As DataRow, ByVal fieldName As String) As Boolean
-        Dim b_row As Boolean = GetRowEditable(row)
-        If Not b_row Then
+        If Not GetRowEditable(row) Then
             Return False
         End If
         Dim drcon As DataRow = ds.Tables("GRID_CAR").Select("COL_FIELD='" & fieldName & "'")(0)
@@ -1697,12 +1664,7 @@ Public Class CGridControl
             Return False
         End If
         If ds.Tables("GRID_CAR").Select("COL_FIELD='" & fieldName & "'").Length > 0 Then
-            Dim s As String = ds.Tables("GRID_CAR").Select("COL_FIELD='" & fieldName & "'")(0).Item("B_EDIT").ToString()
-            If s = "只读" Then
-                Return False
-            Else
-                Return True
-            End If
+            Return ds.Tables("GRID_CAR").Select("COL_FIELD='" & fieldName & "'")(0).Item("B_EDIT").ToString() <> "只读"
         Else
             Return False
         End If
@@ -1755,11 +1717,7 @@ Public Class CGridControl
             Next
         End If
         If ZD_B_OWN AndAlso ZD_CREATE_BY_CODE <> "" Then
-            If row(ZD_CREATE_BY_CODE).ToString() = UserInfo.userName Then
-                Return True
-            Else
-                Return False
-            End If
+            Return row(ZD_CREATE_BY_CODE).ToString() = UserInfo.userName
         Else
             Return True
         End If
@@ -1791,8 +1749,7 @@ Public Class CGridControl
     Public ZD_EASY_CHECK As String = ""
     Public b_ZD As Boolean = False
     Public Sub ValidateRow1(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.BaseContainerValidateEditorEventArgs)
-        If Not e.Value Is Nothing AndAlso e.Value.ToString() <> "" Then
-        Else
+        If e.Value Is Nothing OrElse e.Value.ToString() = "" Then
             e.Value = System.DBNull.Value
         End If
 
@@ -1803,8 +1760,7 @@ Public Class CGridControl
             Exit Sub
         End If
         Dim dr As DataRow = gv.GetDataRow(e.RowHandle)
-        Dim gd As GridCell() = gv.GetSelectedCells()
-        For Each c As GridCell In gd
+        For Each c As GridCell In gv.GetSelectedCells()
             If c.RowHandle = e.RowHandle AndAlso c.Column.FieldName = e.Column.FieldName Then
                 Exit Sub
             End If
@@ -1886,9 +1842,7 @@ Public Class CGridControl
                     Try
 
                         For Each item As String In dr1.Item("VAL1").ToString().Split(",")
-                            If item <> dr.Item(colName).ToString() Then
-
-                            Else
+                            If item = dr.Item(colName).ToString() Then
                                 Exit Try
                             End If
                         Next
@@ -2010,12 +1964,7 @@ Public Class CGridControl
     End Sub
     Public ChangedColumns As New ArrayList()
     Public Function isChangeColumn(ByVal col As String) As Boolean
-        If ChangedColumns.Contains(col) Then
-            Return True
-
-        Else
-            Return False
-        End If
+        Return ChangedColumns.Contains(col)
     End Function
     Private Function GetMultiSelectedDataRow(ByVal grd As GridControl) As DataRow()
         Try
@@ -2028,8 +1977,7 @@ Public Class CGridControl
             If vIRs.Length <> 0 Then
                 Dim drs(vIRs.Length - 1) As DataRow
                 For i As Integer = 0 To vIRs.Length - 1
-                    Dim dr As DataRow = grv.GetDataRow(vIRs(i))
-                    drs(i) = dr
+                    drs(i) = grv.GetDataRow(vIRs(i))
                 Next
                 Return drs
             Else
@@ -2144,8 +2092,7 @@ Public Class CGridControl
                     End If
                 Next
 
-                Dim table_name As String = dt.TableName
-                Dim existsql As String = "select count(*) from " + table_name + " where " + colRptList + "='" + rptval.Replace("'", "''") + "' and " + keyCode + " <> " + dr(keyCode).ToString()
+                Dim existsql As String = "select count(*) from " + dt.TableName + " where " + colRptList + "='" + rptval.Replace("'", "''") + "' and " + keyCode + " <> " + dr(keyCode).ToString()
                 Dim exists As String = UIProxy.GetSingleValBySQL(existsql)
                 If Val(exists) > 0 Then
                     Return "检测到数据库有重复信息【" + rptval + "】，请检查，并避免重复录入！"

@@ -18,8 +18,7 @@ Public Class frmSelectLayout
         For Each itemStr As String In fileArray
             ' The file name is the text after the last "/".
             Dim tempstr As String = itemStr.Split("/")(itemStr.Split("/").Length - 1)
-            Dim flag As Boolean = tempstr.EndsWith(bizType & ".xml") AndAlso tempstr.StartsWith(userName & "_")
-            If (flag) Then
+            If tempstr.EndsWith(bizType & ".xml") AndAlso tempstr.StartsWith(userName & "_") Then
                 ' The plain user_bizType file is skipped, so only named layouts appear.
                 If tempstr = userName & "_" & bizType & ".xml" Then Continue For
                 ' For "u1_Wide_B1.xml" the listed name is "Wide", the text between the first two
