@@ -56,23 +56,23 @@ Public Class CGridControl
         If Not IO.Directory.Exists(Application.StartupPath + "/Layout/") Then
             IO.Directory.CreateDirectory(Application.StartupPath + "/Layout/")
         End If
-        Dim myO As OptionsLayoutGrid = New OptionsLayoutGrid()
-        myO.Columns.StoreAllOptions = True
-        myO.Columns.StoreAppearance = True
-        myO.Columns.StoreLayout = True
-        MainView.SaveLayoutToXml(Application.StartupPath + "/Layout/" + UserInfo.userName + "_" + BizType + ".xml", myO)
+        Dim layoutOptions As OptionsLayoutGrid = New OptionsLayoutGrid()
+        layoutOptions.Columns.StoreAllOptions = True
+        layoutOptions.Columns.StoreAppearance = True
+        layoutOptions.Columns.StoreLayout = True
+        MainView.SaveLayoutToXml(Application.StartupPath + "/Layout/" + UserInfo.userName + "_" + BizType + ".xml", layoutOptions)
         MessageBox.Show("已保存个性化布局，下次打开模块会默认加载此布局")
     End Sub
     Private Sub LoadLayout(ByVal sender As Object, ByVal e As System.EventArgs)
         If Not IO.Directory.Exists(Application.StartupPath + "/Layout/") Then
             IO.Directory.CreateDirectory(Application.StartupPath + "/Layout/")
         End If
-        Dim myO As OptionsLayoutGrid = New OptionsLayoutGrid()
-        myO.Columns.StoreAllOptions = True
-        myO.Columns.StoreAppearance = True
-        myO.Columns.StoreLayout = True
+        Dim layoutOptions As OptionsLayoutGrid = New OptionsLayoutGrid()
+        layoutOptions.Columns.StoreAllOptions = True
+        layoutOptions.Columns.StoreAppearance = True
+        layoutOptions.Columns.StoreLayout = True
         If IO.File.Exists(Application.StartupPath + "/Layout/" + UserInfo.userName + "_" + BizType + ".xml") Then
-            MainView.RestoreLayoutFromXml(Application.StartupPath + "/Layout/" + UserInfo.userName + "_" + BizType + ".xml", myO)
+            MainView.RestoreLayoutFromXml(Application.StartupPath + "/Layout/" + UserInfo.userName + "_" + BizType + ".xml", layoutOptions)
         End If
     End Sub
     Private Sub DeleteLayout(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -125,14 +125,14 @@ Public Class CGridControl
     End Sub
 
     Public Function GetColCaption(ByVal zdy_caption As String) As String
-        Dim filedName As String = ""
+        Dim fieldName As String = ""
         For Each column As GridColumn In DirectCast(MainView, GridView).Columns
             If column.Caption = zdy_caption Then
-                filedName = column.FieldName
+                fieldName = column.FieldName
             End If
         Next
-        If ds.Tables(0).Select("COL_FIELD = '" + filedName + "'").Length > 0 Then
-            Dim cap As String = ds.Tables(0).Select("COL_FIELD = '" + filedName + "'")(0).Item("COL_CAPTION").ToString()
+        If ds.Tables(0).Select("COL_FIELD = '" + fieldName + "'").Length > 0 Then
+            Dim cap As String = ds.Tables(0).Select("COL_FIELD = '" + fieldName + "'")(0).Item("COL_CAPTION").ToString()
             Return cap
         Else
             Return ""
@@ -164,11 +164,11 @@ Public Class CGridControl
             If Not IO.Directory.Exists(Application.StartupPath + "/Layout/") Then
                 IO.Directory.CreateDirectory(Application.StartupPath + "/Layout/")
             End If
-            Dim myO As OptionsLayoutGrid = New OptionsLayoutGrid()
-            myO.Columns.StoreAllOptions = True
-            myO.Columns.StoreAppearance = True
-            myO.Columns.StoreLayout = True
-            MainView.SaveLayoutToXml(Application.StartupPath + "/Layout/" + UserInfo.userName + "_" + layoutName + "_" + BizType + ".xml", myO)
+            Dim layoutOptions As OptionsLayoutGrid = New OptionsLayoutGrid()
+            layoutOptions.Columns.StoreAllOptions = True
+            layoutOptions.Columns.StoreAppearance = True
+            layoutOptions.Columns.StoreLayout = True
+            MainView.SaveLayoutToXml(Application.StartupPath + "/Layout/" + UserInfo.userName + "_" + layoutName + "_" + BizType + ".xml", layoutOptions)
             ZDYname = layoutName
             MessageBox.Show("已保存为自定义布局：" + layoutName)
         End If
@@ -178,17 +178,17 @@ Public Class CGridControl
         If Not IO.Directory.Exists(Application.StartupPath + "/Layout/") Then
             IO.Directory.CreateDirectory(Application.StartupPath + "/Layout/")
         End If
-        Dim myO As OptionsLayoutGrid = New OptionsLayoutGrid()
-        myO.Columns.StoreAllOptions = True
-        myO.Columns.StoreAppearance = True
-        myO.Columns.StoreLayout = True
+        Dim layoutOptions As OptionsLayoutGrid = New OptionsLayoutGrid()
+        layoutOptions.Columns.StoreAllOptions = True
+        layoutOptions.Columns.StoreAppearance = True
+        layoutOptions.Columns.StoreLayout = True
 
         Dim frm As New frmSelectLayout
         frm.bizType = BizType
         If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
             If IO.File.Exists(Application.StartupPath + "/Layout/" + UserInfo.userName + "_" + frm.lbcList.SelectedItem.ToString() + "_" + BizType + ".xml") Then
                 ZDYname = frm.lbcList.SelectedItem.ToString()
-                MainView.RestoreLayoutFromXml(Application.StartupPath + "/Layout/" + UserInfo.userName + "_" + frm.lbcList.SelectedItem.ToString() + "_" + BizType + ".xml", myO)
+                MainView.RestoreLayoutFromXml(Application.StartupPath + "/Layout/" + UserInfo.userName + "_" + frm.lbcList.SelectedItem.ToString() + "_" + BizType + ".xml", layoutOptions)
             End If
 
         End If
@@ -235,8 +235,8 @@ Public Class CGridControl
 
         grdView.OptionsView.EnableAppearanceOddRow = True
         grdView.Appearance.OddRow.BackColor = Color.FromArgb(230, 240, 255)
-        AddHandler grdView.MouseMove, AddressOf onMouseMove2
-        AddHandler grdView.RowStyle, AddressOf OnRowStyle2
+        AddHandler grdView.MouseMove, AddressOf hotTrackMouseMove
+        AddHandler grdView.RowStyle, AddressOf hotTrackRowStyle
 
     End Sub
 
@@ -261,8 +261,8 @@ Public Class CGridControl
                 End If
                 Try
 
-                    RemoveHandler grdView.MouseMove, AddressOf onMouseMove2
-                    RemoveHandler grdView.RowStyle, AddressOf OnRowStyle2
+                    RemoveHandler grdView.MouseMove, AddressOf hotTrackMouseMove
+                    RemoveHandler grdView.RowStyle, AddressOf hotTrackRowStyle
                     grdView.OptionsSelection.EnableAppearanceFocusedCell = False
                     grdView.OptionsSelection.EnableAppearanceFocusedRow = False
                     grdView.OptionsView.EnableAppearanceOddRow = False
@@ -284,8 +284,8 @@ Public Class CGridControl
                     grdView.OptionsSelection.EnableAppearanceFocusedRow = True
                     grdView.OptionsView.EnableAppearanceOddRow = True
                     grdView.OptionsSelection.EnableAppearanceHideSelection = True
-                    AddHandler grdView.MouseMove, AddressOf onMouseMove2
-                    AddHandler grdView.RowStyle, AddressOf OnRowStyle2
+                    AddHandler grdView.MouseMove, AddressOf hotTrackMouseMove
+                    AddHandler grdView.RowStyle, AddressOf hotTrackRowStyle
                 End Try
 
             Catch ex As Exception
@@ -408,7 +408,7 @@ Public Class CGridControl
                                         Exit Sub
                                     End If
                                     For Each row As DataRow In dr
-                                        If row.RowState = data.DataRowState.Deleted Then
+                                        If row.RowState = DataRowState.Deleted Then
                                             Continue For
                                         End If
                                         If frm.CDateEdit1.EditValue Is Nothing Then
@@ -421,7 +421,7 @@ Public Class CGridControl
                                 ElseIf d.chkAll.Checked Then
                                     If TypeOf DataSource Is DataView Then
                                         For Each drv As DataRowView In DirectCast(DataSource, DataView)
-                                            If drv.Row.RowState = data.DataRowState.Deleted Then
+                                            If drv.Row.RowState = DataRowState.Deleted Then
                                                 Continue For
                                             End If
                                             If frm.CDateEdit1.EditValue Is Nothing Then
@@ -437,7 +437,7 @@ Public Class CGridControl
                                             Exit Sub
                                         End If
                                         For Each row As DataRow In dt.Rows
-                                            If row.RowState = data.DataRowState.Deleted Then
+                                            If row.RowState = DataRowState.Deleted Then
                                                 Continue For
                                             End If
                                             If frm.CDateEdit1.EditValue Is Nothing Then
@@ -467,7 +467,7 @@ Public Class CGridControl
                                         Exit Sub
                                     End If
                                     For Each row As DataRow In dr
-                                        If row.RowState = data.DataRowState.Deleted Then
+                                        If row.RowState = DataRowState.Deleted Then
                                             Continue For
                                         End If
                                         If frm.edtComboBox.EditValue Is Nothing Then
@@ -481,7 +481,7 @@ Public Class CGridControl
                                     Dim dt As DataTable = Nothing
                                     If TypeOf DataSource Is DataView Then
                                         For Each drv As DataRowView In DirectCast(DataSource, DataView)
-                                            If drv.Row.RowState = data.DataRowState.Deleted Then
+                                            If drv.Row.RowState = DataRowState.Deleted Then
                                                 Continue For
                                             End If
                                             If frm.edtComboBox.EditValue Is Nothing Then
@@ -497,7 +497,7 @@ Public Class CGridControl
                                             Exit Sub
                                         End If
                                         For Each row As DataRow In dt.Rows
-                                            If row.RowState = data.DataRowState.Deleted Then
+                                            If row.RowState = DataRowState.Deleted Then
                                                 Continue For
                                             End If
                                             If frm.edtComboBox.EditValue Is Nothing Then
@@ -521,7 +521,7 @@ Public Class CGridControl
                                         Exit Sub
                                     End If
                                     For Each row As DataRow In dr
-                                        If row.RowState = data.DataRowState.Deleted Then
+                                        If row.RowState = DataRowState.Deleted Then
                                             Continue For
                                         End If
                                         If frm.CTextEdit1.EditValue Is Nothing Then
@@ -535,7 +535,7 @@ Public Class CGridControl
                                     Dim dt As DataTable = Nothing
                                     If TypeOf DataSource Is DataView Then
                                         For Each drv As DataRowView In DirectCast(DataSource, DataView)
-                                            If drv.Row.RowState = data.DataRowState.Deleted Then
+                                            If drv.Row.RowState = DataRowState.Deleted Then
                                                 Continue For
                                             End If
                                             If frm.CTextEdit1.EditValue Is Nothing Then
@@ -551,7 +551,7 @@ Public Class CGridControl
                                             Exit Sub
                                         End If
                                         For Each row As DataRow In dt.Rows
-                                            If row.RowState = data.DataRowState.Deleted Then
+                                            If row.RowState = DataRowState.Deleted Then
                                                 Continue For
                                             End If
                                             If frm.CTextEdit1.EditValue Is Nothing Then
@@ -603,7 +603,7 @@ Public Class CGridControl
             For Each dr As DataRow In drs
                 i += 1
                 wd.Caption = i.ToString() + "/" + drs.Length.ToString()
-                If dr.RowState = data.DataRowState.Deleted Then
+                If dr.RowState = DataRowState.Deleted Then
                     Continue For
                 End If
                 If b_ZD Then
@@ -653,7 +653,7 @@ Public Class CGridControl
                     For Each drv As DataRowView In DirectCast(DataSource, DataView)
                         i += 1
                         wd.Caption = i.ToString() + "/" + DirectCast(DataSource, DataView).Count.ToString()
-                        If drv.Row.RowState = data.DataRowState.Deleted Then
+                        If drv.Row.RowState = DataRowState.Deleted Then
                             Continue For
                         End If
                         If b_ZD Then
@@ -683,7 +683,7 @@ Public Class CGridControl
                     For Each row As DataRow In dt.Rows
                         i += 1
                         wd.Caption = i.ToString() + "/" + dt.Rows.Count.ToString()
-                        If row.RowState = data.DataRowState.Deleted Then
+                        If row.RowState = DataRowState.Deleted Then
                             Continue For
                         End If
                         If b_ZD Then
@@ -739,7 +739,7 @@ Public Class CGridControl
                     For Each dr As DataRow In drs
                         i += 1
                         wd.Caption = i.ToString() + "/" + drs.Length.ToString()
-                        If dr.RowState = data.DataRowState.Deleted Then
+                        If dr.RowState = DataRowState.Deleted Then
                             Continue For
                         End If
                         If b_ZD Then
@@ -767,7 +767,7 @@ Public Class CGridControl
                     For Each drv As DataRowView In DirectCast(DataSource, DataView)
                         i += 1
                         wd.Caption = i.ToString() + "/" + DirectCast(DataSource, DataView).Count.ToString()
-                        If drv.Row.RowState = data.DataRowState.Deleted Then
+                        If drv.Row.RowState = DataRowState.Deleted Then
                             Continue For
                         End If
                         If b_ZD Then
@@ -800,7 +800,7 @@ Public Class CGridControl
                     For Each row As DataRow In dt.Rows
                         i += 1
                         wd.Caption = i.ToString() + "/" + dt.Rows.Count.ToString()
-                        If row.RowState = data.DataRowState.Deleted Then
+                        If row.RowState = DataRowState.Deleted Then
                             Continue For
                         End If
 
@@ -847,7 +847,7 @@ Public Class CGridControl
                     Continue For
                 End If
                 If dr("CALC_MATH").ToString() <> "" AndAlso dr("AUTO_FIELD").ToString() = "" Then
-                    If row.RowState = data.DataRowState.Deleted Then
+                    If row.RowState = DataRowState.Deleted Then
                         Continue For
                     End If
                     Dim str As String = ReplaceMath(dr("CALC_MATH").ToString(), row)
@@ -859,17 +859,17 @@ Public Class CGridControl
                 End If
 
                 If dr("CALC_SQL").ToString() <> "" AndAlso dr("AUTO_FIELD").ToString() = "" Then
-                    If row.RowState = data.DataRowState.Deleted Then
+                    If row.RowState = DataRowState.Deleted Then
                         Continue For
                     End If
                     Dim str As String = ReplaceSQLValues(dr("CALC_SQL").ToString(), row)
                     Dim result As String = ""
                     If Not hs.ContainsKey(str) Then
                         If b_test And Not b_has Then
-                            Dim t As New frmCalcTest
-                            t.edtSql.Text = str
-                            t.ShowDialog()
-                            b_has = t.b_end
+                            Dim calcTest As New frmCalcTest
+                            calcTest.edtSql.Text = str
+                            calcTest.ShowDialog()
+                            b_has = calcTest.b_end
                         End If
                         result = UIProxy.GetSingleValBySQL(str)
                         hs.Add(str, result)
@@ -900,25 +900,25 @@ Public Class CGridControl
         Dim etime As String = month + dayCount.ToString() + "235959"
         Dim httpReqs As System.Net.HttpWebRequest
         Dim httpResp As System.Net.HttpWebResponse
-        Dim htmls As String
+        Dim json As String
         Dim reader As IO.StreamReader
         Dim rstream As System.IO.Stream
-        Dim uristr As New Uri(My.Settings.GpsUrl + "?fun=getMeters&car_id=" + carid + "&stime=" + stime + "&etime=" + etime)
-        httpReqs = System.Net.HttpWebRequest.CreateDefault(uristr)
+        Dim requestUri As New Uri(My.Settings.GpsUrl + "?fun=getMeters&car_id=" + carid + "&stime=" + stime + "&etime=" + etime)
+        httpReqs = System.Net.HttpWebRequest.CreateDefault(requestUri)
         httpReqs.Method = "POST"
         httpResp = httpReqs.GetResponse()
         rstream = httpResp.GetResponseStream()
         reader = New IO.StreamReader(rstream)
-        htmls = reader.ReadToEnd()
+        json = reader.ReadToEnd()
         httpResp.Close()
         Dim jsonSerializer As New System.Web.Script.Serialization.JavaScriptSerializer
-        Dim dcRet As Dictionary(Of String, Object) = jsonSerializer.DeserializeObject(htmls)
+        Dim dcRet As Dictionary(Of String, Object) = jsonSerializer.DeserializeObject(json)
         rstream.Close()
         If dcRet("code").ToString().ToUpper() <> "1" Then
             Return ""
         Else
-            Dim o As Object() = dcRet("data")
-            If o.Length < 1 Then
+            Dim readings As Object() = dcRet("data")
+            If readings.Length < 1 Then
                 Return ""
             Else
                 Return dcRet("data")(0)("mileage").ToString()
@@ -941,34 +941,34 @@ Public Class CGridControl
         Try
             Dim httpReqs As System.Net.HttpWebRequest
             Dim httpResp As System.Net.HttpWebResponse
-            Dim htmls As String
+            Dim json As String
             Dim reader As IO.StreamReader
             Dim rstream As System.IO.Stream
-            Dim uristr As New Uri(My.Settings.GpsUrl + "?fun=getGroupCar&gid=" + gpsID)
-            httpReqs = System.Net.HttpWebRequest.CreateDefault(uristr)
+            Dim requestUri As New Uri(My.Settings.GpsUrl + "?fun=getGroupCar&gid=" + gpsID)
+            httpReqs = System.Net.HttpWebRequest.CreateDefault(requestUri)
             httpReqs.Method = "POST"
             httpResp = httpReqs.GetResponse()
             rstream = httpResp.GetResponseStream()
             reader = New IO.StreamReader(rstream)
-            htmls = reader.ReadToEnd()
+            json = reader.ReadToEnd()
             httpResp.Close()
             Dim jsonSerializer As New System.Web.Script.Serialization.JavaScriptSerializer
-            Dim dcRet As Dictionary(Of String, Object) = jsonSerializer.DeserializeObject(htmls)
+            Dim dcRet As Dictionary(Of String, Object) = jsonSerializer.DeserializeObject(json)
             rstream.Close()
             If dcRet("code").ToString().ToUpper() <> "1" Then
                 Exit Sub
             End If
-            Dim o As Object() = dcRet("data")
-            If o.Length < 1 Then
+            Dim cars As Object() = dcRet("data")
+            If cars.Length < 1 Then
                 Exit Sub
             Else
 
                 InitDt()
-                For Each t As Object In o
+                For Each car As Object In cars
                     Dim row As DataRow = dtGPS.NewRow
                     row("ID") = UIProxy.GetPKID()
-                    row("NAME") = t("carno").ToString()
-                    row("CAR_ID") = t("id").ToString()
+                    row("NAME") = car("carno").ToString()
+                    row("CAR_ID") = car("id").ToString()
                     dtGPS.Rows.Add(row)
                 Next
             End If
@@ -995,7 +995,7 @@ Public Class CGridControl
         For Each dr As DataRow In dv.ToTable().Rows
 
             If dr("CALC_MATH").ToString() <> "" AndAlso dr("B_AUTO_MATH").ToString() = "1" AndAlso (dr("AUTO_FIELD").ToString() = "" OrElse dr("AUTO_FIELD").ToString() = fieldName) Then
-                If row.RowState = data.DataRowState.Deleted Then
+                If row.RowState = DataRowState.Deleted Then
                     Continue For
                 End If
                 Dim str As String = ReplaceMath(dr("CALC_MATH").ToString(), row)
@@ -1009,7 +1009,7 @@ Public Class CGridControl
                 If Not (dr("B_AUTO_SQL").ToString() = "1" AndAlso (dr("AUTO_FIELD").ToString() = "" OrElse dr("AUTO_FIELD").ToString() = fieldName)) Then
                     Continue For
                 End If
-                If row.RowState = data.DataRowState.Deleted Then
+                If row.RowState = DataRowState.Deleted Then
                     Continue For
                 End If
                 Dim str As String = ReplaceSQLValues(dr("CALC_SQL").ToString(), row)
@@ -1088,26 +1088,26 @@ Public Class CGridControl
     End Sub
 
     Private Sub AddFilterModeMenu(ByRef cms As ContextMenuStrip)
-        Dim t1 As New ToolStripMenuItem("设置筛选模式")
-        t1.DropDownItems.Add("标准模式")
-        AddHandler t1.DropDownItems(0).Click, AddressOf setColList
-        t1.DropDownItems.Add("勾选模式")
-        AddHandler t1.DropDownItems(1).Click, AddressOf setColChecklist
-        cms.Items.Add(t1)
+        Dim filterModeMenu As New ToolStripMenuItem("设置筛选模式")
+        filterModeMenu.DropDownItems.Add("标准模式")
+        AddHandler filterModeMenu.DropDownItems(0).Click, AddressOf setColList
+        filterModeMenu.DropDownItems.Add("勾选模式")
+        AddHandler filterModeMenu.DropDownItems(1).Click, AddressOf setColChecklist
+        cms.Items.Add(filterModeMenu)
     End Sub
     Private Sub AddZdyLayoutMenu(ByRef cms As ContextMenuStrip)
         cms.Items.Add(New ToolStripSeparator)
-        Dim t2 As New ToolStripMenuItem("自定义布局")
-        t2.DropDownItems.Add("读取我的自定义布局")
-        AddHandler t2.DropDownItems(0).Click, AddressOf readZDYlayout
-        t2.DropDownItems.Add(New ToolStripSeparator)
-        t2.DropDownItems.Add("更改列名")
-        AddHandler t2.DropDownItems(2).Click, AddressOf colRename
-        t2.DropDownItems.Add("重置列名")
-        AddHandler t2.DropDownItems(3).Click, AddressOf colResetName
-        t2.DropDownItems.Add("保存为自定义布局", My.Resources.Save)
-        AddHandler t2.DropDownItems(4).Click, AddressOf saveZDYlayout
-        cms.Items.Add(t2)
+        Dim layoutMenu As New ToolStripMenuItem("自定义布局")
+        layoutMenu.DropDownItems.Add("读取我的自定义布局")
+        AddHandler layoutMenu.DropDownItems(0).Click, AddressOf readZDYlayout
+        layoutMenu.DropDownItems.Add(New ToolStripSeparator)
+        layoutMenu.DropDownItems.Add("更改列名")
+        AddHandler layoutMenu.DropDownItems(2).Click, AddressOf colRename
+        layoutMenu.DropDownItems.Add("重置列名")
+        AddHandler layoutMenu.DropDownItems(3).Click, AddressOf colResetName
+        layoutMenu.DropDownItems.Add("保存为自定义布局", My.Resources.Save)
+        AddHandler layoutMenu.DropDownItems(4).Click, AddressOf saveZDYlayout
+        cms.Items.Add(layoutMenu)
     End Sub
     Private Sub cmsOpening(sender As Object, e As System.EventArgs)
         If BizType = "" Then
@@ -1182,14 +1182,14 @@ Public Class CGridControl
             cms.Items.Add("数据透视", My.Resources.柱状图)
             AddHandler cms.Items(cms.Items.Count - 1).Click, AddressOf goChart
             cms.Items.Add(New ToolStripSeparator)
-            Dim t1 As New ToolStripMenuItem("列固定", My.Resources.固定_固定)
-            t1.DropDownItems.Add("固定在左侧", My.Resources.固定左边)
-            AddHandler t1.DropDownItems(0).Click, AddressOf setLeft
-            t1.DropDownItems.Add("固定在右侧", My.Resources.固定右边)
-            AddHandler t1.DropDownItems(1).Click, AddressOf setRight
-            t1.DropDownItems.Add("取消固定", My.Resources.固定_取消固定)
-            AddHandler t1.DropDownItems(2).Click, AddressOf CancelSet
-            cms.Items.Add(t1)
+            Dim fixMenu As New ToolStripMenuItem("列固定", My.Resources.固定_固定)
+            fixMenu.DropDownItems.Add("固定在左侧", My.Resources.固定左边)
+            AddHandler fixMenu.DropDownItems(0).Click, AddressOf setLeft
+            fixMenu.DropDownItems.Add("固定在右侧", My.Resources.固定右边)
+            AddHandler fixMenu.DropDownItems(1).Click, AddressOf setRight
+            fixMenu.DropDownItems.Add("取消固定", My.Resources.固定_取消固定)
+            AddHandler fixMenu.DropDownItems(2).Click, AddressOf CancelSet
+            cms.Items.Add(fixMenu)
             cms.Items.Add("设置列的字体颜色", My.Resources.字体颜色)
             AddHandler cms.Items(cms.Items.Count - 1).Click, AddressOf setForeColor
             cms.Items.Add("设置列的背景色", My.Resources.背景色)
@@ -1209,17 +1209,17 @@ Public Class CGridControl
             Exit Sub
         End If
         Dim userDr As DataRow = UIProxy.GetDataSet("S_STAFF", " and STAFF_CODE='" + UserInfo.userCode + "'").Tables(0).Rows(0)
-        Dim trads As DataSet = UIProxy.GetDataSet("GRID_BIZ_TYPE", " AND BIZ_TYPE='" & BizType & "' ")
-        _sql = trads.Tables(0).Rows(0).Item("BIZ_SQL").ToString()
-        If trads.Tables(0).Columns.Contains("BIZ_SQL2") Then
-            _sql = trads.Tables(0).Rows(0).Item("BIZ_SQL").ToString() & trads.Tables(0).Rows(0).Item("BIZ_SQL2").ToString()
+        Dim bizTypeDs As DataSet = UIProxy.GetDataSet("GRID_BIZ_TYPE", " AND BIZ_TYPE='" & BizType & "' ")
+        _sql = bizTypeDs.Tables(0).Rows(0).Item("BIZ_SQL").ToString()
+        If bizTypeDs.Tables(0).Columns.Contains("BIZ_SQL2") Then
+            _sql = bizTypeDs.Tables(0).Rows(0).Item("BIZ_SQL").ToString() & bizTypeDs.Tables(0).Rows(0).Item("BIZ_SQL2").ToString()
         End If
 
-        _biz_table = trads.Tables(0).Rows(0).Item("BIZ_TABLE").ToString()
+        _biz_table = bizTypeDs.Tables(0).Rows(0).Item("BIZ_TABLE").ToString()
 
         If TypeOf MainView Is GridView Then
             Dim gv As GridView = DirectCast(MainView, GridView)
-            Dim autow As String = trads.Tables(0).Rows(0).Item("AUTO_WIDTH").ToString()
+            Dim autow As String = bizTypeDs.Tables(0).Rows(0).Item("AUTO_WIDTH").ToString()
 
             If autow = "1" Then
                 gv.OptionsView.ColumnAutoWidth = True
@@ -1227,16 +1227,16 @@ Public Class CGridControl
                 gv.OptionsView.ColumnAutoWidth = False
             End If
 
-            Dim showFooter As String = trads.Tables(0).Rows(0).Item("SHOW_FOOTER").ToString()
+            Dim showFooter As String = bizTypeDs.Tables(0).Rows(0).Item("SHOW_FOOTER").ToString()
             If showFooter = "1" Then
                 gv.OptionsView.ShowFooter = True
             Else
                 gv.OptionsView.ShowFooter = False
             End If
-            Dim showCaption As String = trads.Tables(0).Rows(0).Item("SHOW_CAPTION").ToString()
+            Dim showCaption As String = bizTypeDs.Tables(0).Rows(0).Item("SHOW_CAPTION").ToString()
             If showCaption = "1" Then
                 gv.OptionsView.ShowViewCaption = True
-                gv.ViewCaption = trads.Tables(0).Rows(0).Item("VIEW_CAPTION").ToString()
+                gv.ViewCaption = bizTypeDs.Tables(0).Rows(0).Item("VIEW_CAPTION").ToString()
             Else
                 gv.OptionsView.ShowViewCaption = False
             End If
@@ -1566,12 +1566,12 @@ Public Class CGridControl
             Dim pasteDate As DateTime
             If Clipboard.GetText().Trim().Split(vbNewLine).Length > 1 Then
                 Dim cell As DevExpress.XtraGrid.Views.Base.GridCell = dcs(0)
-                Dim row As Integer = 0
+                Dim rowOffset As Integer = 0
                 For Each item As String In Clipboard.GetText().Trim().Split(vbNewLine)
-                    If getCellEditable(DirectCast(MainView, GridView).GetDataRow(cell.RowHandle + row), New DevExpress.XtraGrid.Views.Base.GridCell(cell.RowHandle + row, cell.Column)) Then
-                        DirectCast(MainView, GridView).SetRowCellValue(cell.RowHandle + row, cell.Column.FieldName, item.Trim())
+                    If getCellEditable(DirectCast(MainView, GridView).GetDataRow(cell.RowHandle + rowOffset), New DevExpress.XtraGrid.Views.Base.GridCell(cell.RowHandle + rowOffset, cell.Column)) Then
+                        DirectCast(MainView, GridView).SetRowCellValue(cell.RowHandle + rowOffset, cell.Column.FieldName, item.Trim())
                     End If
-                    row = row + 1
+                    rowOffset = rowOffset + 1
                 Next
             ElseIf DateTime.TryParse(Clipboard.GetText(), pasteDate) Then
                 For Each dc As DevExpress.XtraGrid.Views.Base.GridCell In dcs
@@ -1972,12 +1972,12 @@ Public Class CGridControl
             If grv.RowCount = 0 Then
                 Return Nothing
             End If
-            Dim vIRs() As Integer = grv.GetSelectedRows()
+            Dim selectedHandles() As Integer = grv.GetSelectedRows()
 
-            If vIRs.Length <> 0 Then
-                Dim drs(vIRs.Length - 1) As DataRow
-                For i As Integer = 0 To vIRs.Length - 1
-                    drs(i) = grv.GetDataRow(vIRs(i))
+            If selectedHandles.Length <> 0 Then
+                Dim drs(selectedHandles.Length - 1) As DataRow
+                For i As Integer = 0 To selectedHandles.Length - 1
+                    drs(i) = grv.GetDataRow(selectedHandles(i))
                 Next
                 Return drs
             Else
@@ -1988,7 +1988,7 @@ Public Class CGridControl
             Return Nothing
         End Try
     End Function
-    Private Sub onMouseMove2(ByVal sender As Object, ByVal e As MouseEventArgs)
+    Private Sub hotTrackMouseMove(ByVal sender As Object, ByVal e As MouseEventArgs)
         Dim grdView As GridView = DirectCast(MainView, GridView)
         Dim hitInfo As DevExpress.XtraGrid.Views.Grid.ViewInfo.GridHitInfo = grdView.CalcHitInfo(e.Location)
         Dim isRowChanged As Boolean = False
@@ -2019,7 +2019,7 @@ Public Class CGridControl
         End If
     End Sub
 
-    Private Sub OnRowStyle2(ByVal sender As Object, ByVal e As RowStyleEventArgs)
+    Private Sub hotTrackRowStyle(ByVal sender As Object, ByVal e As RowStyleEventArgs)
         Dim grdView As GridView = DirectCast(MainView, GridView)
 
         If e.RowHandle = currentRowHandle AndAlso grdView.IsRowSelected(currentRowHandle) Then
@@ -2058,10 +2058,10 @@ Public Class CGridControl
             For Each dr As DataRow In dt.Rows
                 i += 1
                 wd.Caption = i.ToString() + "/" + dt.Rows.Count.ToString()
-                If dr.RowState = data.DataRowState.Deleted Then
+                If dr.RowState = DataRowState.Deleted Then
                     Continue For
                 End If
-                If dr.RowState = data.DataRowState.Unchanged Then
+                If dr.RowState = DataRowState.Unchanged Then
                     Continue For
                 End If
                 Dim rptval As String = ""
@@ -2073,9 +2073,9 @@ Public Class CGridControl
                 If rptval = "" Then
                     Continue For
                 End If
-                Dim i1 As Integer = 0
+                Dim matchCount As Integer = 0
                 For Each dr2 As DataRow In dt.Rows
-                    If dr2.RowState = data.DataRowState.Deleted Then
+                    If dr2.RowState = DataRowState.Deleted Then
                         Continue For
                     End If
                     Dim rptval2 As String = ""
@@ -2085,9 +2085,9 @@ Public Class CGridControl
                         End If
                     Next
                     If rptval2 = rptval Then
-                        i1 = i1 + 1
+                        matchCount = matchCount + 1
                     End If
-                    If i1 = 2 Then
+                    If matchCount = 2 Then
                         Return "检测到重复信息【" + rptval + "】，请检查，并避免重复数据！"
                     End If
                 Next
