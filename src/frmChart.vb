@@ -89,25 +89,25 @@ Public Class frmChart
         chartData.Series.Clear()
         dt = New DataTable
         ' Group columns are the selected rows whose type is 分组 or still empty. This count must
-        ' match the loop below, or StrArr is indexed past its end.
-        Dim N As Integer = CInt(dtConfig.Compute("COUNT(B_SEL)", "B_SEL = 1 AND (FTYPE='分组' or FTYPE ='')"))
-        If N = 0 Then
+        ' match the loop below, or groupFields is indexed past its end.
+        Dim groupCount As Integer = CInt(dtConfig.Compute("COUNT(B_SEL)", "B_SEL = 1 AND (FTYPE='分组' or FTYPE ='')"))
+        If groupCount = 0 Then
             Exit Sub
         End If
-        Dim StrArr(N - 1) As String
+        Dim groupFields(groupCount - 1) As String
         Dim ii As Integer = 0
         For Each row As DataRow In dtConfig.Rows
             If row("B_SEL").ToString = "1" AndAlso (row("FTYPE").ToString = "分组" OrElse row("FTYPE").ToString = "") Then
-                StrArr.SetValue(row("FCODE").ToString, ii)
+                groupFields(ii) = row("FCODE").ToString
                 ii += 1
             End If
         Next
         ' ToTable with distinct set to True gives one row per distinct combination of the group
         ' columns. Each row is one chart argument.
-        Dim dtSrc As DataTable = dtOri.DefaultView.ToTable(True, StrArr)     '源表
-        ' Copied before MY_COL and the value columns are added, so dtx holds only the group
-        ' columns used to build each filter.
-        Dim dtx As DataTable = dtSrc.Copy
+        Dim dtSrc As DataTable = dtOri.DefaultView.ToTable(True, groupFields)     '源表
+        ' Copied before MY_COL and the value columns are added, so dtGroupCols holds only the
+        ' group columns used to build each filter.
+        Dim dtGroupCols As DataTable = dtSrc.Copy
         If dtSrc.Columns.Count >= 1 Then
             dtSrc.Columns.Add("MY_COL")
             For Each row As DataRow In dtSrc.Rows
@@ -142,23 +142,23 @@ Public Class frmChart
                 chartData.Series.Add(ser)
 
                 ser.Visible = True
-                For Each row2 As DataRow In dtSrc.Rows
-                    Dim wh As String = " 1=1 "
-                    For Each col3 As DataColumn In dtx.Columns
+                For Each srcRow As DataRow In dtSrc.Rows
+                    Dim groupFilter As String = " 1=1 "
+                    For Each groupCol As DataColumn In dtGroupCols.Columns
                         ' A DBNull group value is matched with "is null", any other value (also
                         ' "") with an equality test.
-                        If IsDBNull(row2(col3.Caption)) Then
-                            wh += " AND " + col3.Caption + " is null "
+                        If IsDBNull(srcRow(groupCol.Caption)) Then
+                            groupFilter += " AND " + groupCol.Caption + " is null "
                         Else
                             ' Single quotes are doubled so that values containing a quote keep the
                             ' filter expression valid.
-                            wh += " AND " + col3.Caption + "='" + row2(col3.Caption).ToString.Replace("'", "''") + "'"
+                            groupFilter += " AND " + groupCol.Caption + "='" + srcRow(groupCol.Caption).ToString.Replace("'", "''") + "'"
                         End If
 
                     Next
 
                     ' Sums only the source rows whose group columns all equal this row's values.
-                    row2(row("FCODE").ToString) = dtOri.Compute("SUM(" + row("FCODE").ToString + ")", wh)
+                    srcRow(row("FCODE").ToString) = dtOri.Compute("SUM(" + row("FCODE").ToString + ")", groupFilter)
 
                 Next
 
@@ -173,19 +173,19 @@ Public Class frmChart
                 chartData.Series.Add(ser)
 
                 ser.Visible = True
-                For Each row2 As DataRow In dtSrc.Rows
-                    Dim wh As String = " 1=1 "
-                    For Each col3 As DataColumn In dtx.Columns
-                        If IsDBNull(row2(col3.Caption)) Then
-                            wh += " AND " + col3.Caption + " is null "
+                For Each srcRow As DataRow In dtSrc.Rows
+                    Dim groupFilter As String = " 1=1 "
+                    For Each groupCol As DataColumn In dtGroupCols.Columns
+                        If IsDBNull(srcRow(groupCol.Caption)) Then
+                            groupFilter += " AND " + groupCol.Caption + " is null "
                         Else
-                            wh += " AND " + col3.Caption + "='" + row2(col3.Caption).ToString.Replace("'", "''") + "'"
+                            groupFilter += " AND " + groupCol.Caption + "='" + srcRow(groupCol.Caption).ToString.Replace("'", "''") + "'"
                         End If
 
                     Next
 
                     ' COUNT counts the non-null values of the field within the group.
-                    row2(row("FCODE").ToString) = dtOri.Compute("COUNT(" + row("FCODE").ToString + ")", wh)
+                    srcRow(row("FCODE").ToString) = dtOri.Compute("COUNT(" + row("FCODE").ToString + ")", groupFilter)
 
                 Next
             End If
@@ -201,21 +201,21 @@ Public Class frmChart
 
                 ser.Visible = True
 
-                For Each row2 As DataRow In dtSrc.Rows
+                For Each srcRow As DataRow In dtSrc.Rows
 
-                    Dim wh As String = " 1=1 "
-                    For Each col3 As DataColumn In dtx.Columns
-                        If IsDBNull(row2(col3.Caption)) Then
-                            wh += " AND " + col3.Caption + " is null "
+                    Dim groupFilter As String = " 1=1 "
+                    For Each groupCol As DataColumn In dtGroupCols.Columns
+                        If IsDBNull(srcRow(groupCol.Caption)) Then
+                            groupFilter += " AND " + groupCol.Caption + " is null "
                         Else
-                            wh += " AND " + col3.Caption + "='" + row2(col3.Caption).ToString.Replace("'", "''") + "'"
+                            groupFilter += " AND " + groupCol.Caption + "='" + srcRow(groupCol.Caption).ToString.Replace("'", "''") + "'"
                         End If
 
                     Next
 
                     ' Val turns a DBNull average ("") into 0. Math.Round uses banker's rounding,
                     ' so 2.5 becomes 2 and 3.5 becomes 4.
-                    row2(row("FCODE").ToString) = Math.Round(Val(dtOri.Compute("AVG(" + row("FCODE").ToString + ")", wh).ToString), 0)
+                    srcRow(row("FCODE").ToString) = Math.Round(Val(dtOri.Compute("AVG(" + row("FCODE").ToString + ")", groupFilter).ToString), 0)
 
                 Next
             End If
@@ -234,10 +234,10 @@ Public Class frmChart
             grdList.DataSource = eView
             ' MY_COL only repeats the group columns, so it is hidden in the table.
             gvList.Columns("MY_COL").Visible = False
-            For Each col3 As GridColumn In gvList.Columns
+            For Each col As GridColumn In gvList.Columns
                 ' Captions are taken from the source grid. A field not found there gets an empty
                 ' caption.
-                col3.Caption = getCaptionByField(col3.FieldName)
+                col.Caption = getCaptionByField(col.FieldName)
             Next
             chartData.Refresh()
             chartData.RefreshData()

@@ -16,8 +16,8 @@ Public Class frmMutiInput
         FlowLayoutPanel1.Controls.Clear()
         ' Single quotes in BizType are doubled before it goes into the filter text, and COL_SEQ
         ' sets the order of the radio buttons.
-        Dim ds As DataTable = GUI.LogixConnector.UIProxy.GetDataSet("GRID_CAR", " AND BIZ_TYPE='" & Replace(BizType, "'", "''") & "' order by COL_SEQ").Tables(0)
-        For Each row As DataRow In ds.Rows
+        Dim dt As DataTable = GUI.LogixConnector.UIProxy.GetDataSet("GRID_CAR", " AND BIZ_TYPE='" & Replace(BizType, "'", "''") & "' order by COL_SEQ").Tables(0)
+        For Each row As DataRow In dt.Rows
 
             ' Only writable fields without a DROP_SQL list get a choice.
             If row("B_EDIT").ToString() <> "只读" AndAlso row("DROP_SQL").ToString().Trim() = "" Then

@@ -15,16 +15,16 @@ Public Class frmSelectLayout
         End If
         lbcList.Items.Clear()
         Dim fileArray As String() = System.IO.Directory.GetFiles(Application.StartupPath & "/Layout/")
-        For Each itemStr As String In fileArray
+        For Each filePath As String In fileArray
             ' The file name is the text after the last "/".
-            Dim tempstr As String = itemStr.Split("/")(itemStr.Split("/").Length - 1)
-            If tempstr.EndsWith(bizType & ".xml") AndAlso tempstr.StartsWith(userName & "_") Then
+            Dim fileName As String = filePath.Split("/")(filePath.Split("/").Length - 1)
+            If fileName.EndsWith(bizType & ".xml") AndAlso fileName.StartsWith(userName & "_") Then
                 ' The plain user_bizType file is skipped, so only named layouts appear.
-                If tempstr = userName & "_" & bizType & ".xml" Then Continue For
+                If fileName = userName & "_" & bizType & ".xml" Then Continue For
                 ' For "u1_Wide_B1.xml" the listed name is "Wide", the text between the first two
                 ' underscores.
-                Dim list As String = tempstr.Split("_")(1).ToString()
-                lbcList.Items.Add(list)
+                Dim layoutName As String = fileName.Split("_")(1).ToString()
+                lbcList.Items.Add(layoutName)
             End If
         Next
     End Sub
