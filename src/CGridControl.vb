@@ -244,9 +244,9 @@ Public Class CGridControl
         ShowPrintPreview()
     End Sub
     Public Sub ExportToExcel()
-        Dim d As New SaveFileDialog
-        d.Filter = "Excel2007/2010文件(*.xlsx)|*.xlsx|Excel2003文件(*.xls)|*.xls"
-        If d.ShowDialog() = Windows.Forms.DialogResult.OK Then
+        Dim saveDialog As New SaveFileDialog
+        saveDialog.Filter = "Excel2007/2010文件(*.xlsx)|*.xlsx|Excel2003文件(*.xls)|*.xls"
+        If saveDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
             Me.Cursor = Cursors.WaitCursor
             Try
 
@@ -272,11 +272,11 @@ Public Class CGridControl
                     grdView.ClearSelection()
                     grdView.RefreshData()
 
-                    If d.FilterIndex = 2 Then
-                        ExportToXls(d.FileName)
+                    If saveDialog.FilterIndex = 2 Then
+                        ExportToXls(saveDialog.FileName)
                     Else
 
-                        ExportToXlsx(d.FileName)
+                        ExportToXlsx(saveDialog.FileName)
                     End If
 
                 Finally
@@ -289,7 +289,7 @@ Public Class CGridControl
                 End Try
 
             Catch ex As Exception
-                MessageBox.Show("文件" + d.FileName + "被其他程序占用，请关闭占用它的程序!", "提示", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show("文件" + saveDialog.FileName + "被其他程序占用，请关闭占用它的程序!", "提示", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End Try
             Me.Cursor = Cursors.Default
         End If
@@ -393,16 +393,16 @@ Public Class CGridControl
             MessageBox.Show("表格为不可编辑状态，无法批量录入!")
             Exit Sub
         End If
-        Dim d As frmMutiInput = New frmMutiInput(BizType)
-        If d.ShowDialog = Windows.Forms.DialogResult.OK Then
+        Dim frmInput As frmMutiInput = New frmMutiInput(BizType)
+        If frmInput.ShowDialog = Windows.Forms.DialogResult.OK Then
 
-            For Each c As System.Windows.Forms.Control In d.FlowLayoutPanel1.Controls
+            For Each c As System.Windows.Forms.Control In frmInput.FlowLayoutPanel1.Controls
                 If TypeOf c Is RadioButton Then
                     If DirectCast(c, RadioButton).Checked Then
                         If DirectCast(c.Tag, DataRow).Item("DATA_TYPE").ToString() = "日期" Then
                             Dim frm As New DialogDate
                             If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
-                                If d.chkSelect.Checked Then
+                                If frmInput.chkSelect.Checked Then
                                     Dim dr As DataRow() = GetMultiSelectedDataRow(Me)
                                     If dr Is Nothing OrElse dr.Length = 0 Then
                                         Exit Sub
@@ -418,7 +418,7 @@ Public Class CGridControl
                                         End If
                                     Next
                                     DoCalcSelectedRows()
-                                ElseIf d.chkAll.Checked Then
+                                ElseIf frmInput.chkAll.Checked Then
                                     If TypeOf DataSource Is DataView Then
                                         For Each drv As DataRowView In DirectCast(DataSource, DataView)
                                             If drv.Row.RowState = DataRowState.Deleted Then
@@ -461,7 +461,7 @@ Public Class CGridControl
                             End If
 
                             If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
-                                If d.chkSelect.Checked Then
+                                If frmInput.chkSelect.Checked Then
                                     Dim dr As DataRow() = GetMultiSelectedDataRow(Me)
                                     If dr Is Nothing OrElse dr.Length = 0 Then
                                         Exit Sub
@@ -477,7 +477,7 @@ Public Class CGridControl
                                         End If
                                     Next
                                     DoCalcSelectedRows()
-                                ElseIf d.chkAll.Checked Then
+                                ElseIf frmInput.chkAll.Checked Then
                                     Dim dt As DataTable = Nothing
                                     If TypeOf DataSource Is DataView Then
                                         For Each drv As DataRowView In DirectCast(DataSource, DataView)
@@ -515,7 +515,7 @@ Public Class CGridControl
                         Else
                             Dim frm As New DialogText
                             If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
-                                If d.chkSelect.Checked Then
+                                If frmInput.chkSelect.Checked Then
                                     Dim dr As DataRow() = GetMultiSelectedDataRow(Me)
                                     If dr Is Nothing OrElse dr.Length = 0 Then
                                         Exit Sub
@@ -531,7 +531,7 @@ Public Class CGridControl
                                         End If
                                     Next
                                     DoCalcSelectedRows()
-                                ElseIf d.chkAll.Checked Then
+                                ElseIf frmInput.chkAll.Checked Then
                                     Dim dt As DataTable = Nothing
                                     If TypeOf DataSource Is DataView Then
                                         For Each drv As DataRowView In DirectCast(DataSource, DataView)
@@ -581,8 +581,8 @@ Public Class CGridControl
         Dim frm As New frmAutoCalcQuest(BizType)
         frm.Show()
         frm.Hide()
-        hs = New Hashtable
-        b_has = False
+        sqlCache = New Hashtable
+        b_testEnded = False
         Dim fieldList As New ArrayList()
         For Each c As System.Windows.Forms.Control In frm.FlowLayoutPanel1.Controls
             If TypeOf c Is CheckBox Then
@@ -632,7 +632,7 @@ Public Class CGridControl
         Dim frm As New frmAutoCalcQuest(BizType)
         frm.Show()
         frm.Hide()
-        hs = New Hashtable
+        sqlCache = New Hashtable
         Dim fieldList As New ArrayList
         For Each c As System.Windows.Forms.Control In frm.FlowLayoutPanel1.Controls
             If TypeOf c Is CheckBox Then
@@ -716,8 +716,8 @@ Public Class CGridControl
         End If
         Dim frm As New frmAutoCalcQuest(BizType)
         If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
-            hs = New Hashtable
-            b_has = False
+            sqlCache = New Hashtable
+            b_testEnded = False
             Dim fieldList As New ArrayList
             For Each c As System.Windows.Forms.Control In frm.FlowLayoutPanel1.Controls
                 If TypeOf c Is CheckBox Then
@@ -826,8 +826,8 @@ Public Class CGridControl
 
 
     End Sub
-    Dim hs As Hashtable
-    Dim b_has As Boolean = False
+    Dim sqlCache As Hashtable
+    Dim b_testEnded As Boolean = False
 
     Private Function b_InArray(ByVal colField As String, ByVal fieldList As ArrayList) As Boolean
         For Each item As String In fieldList
@@ -864,17 +864,17 @@ Public Class CGridControl
                     End If
                     Dim str As String = ReplaceSQLValues(dr("CALC_SQL").ToString(), row)
                     Dim result As String = ""
-                    If Not hs.ContainsKey(str) Then
-                        If b_test And Not b_has Then
+                    If Not sqlCache.ContainsKey(str) Then
+                        If b_test And Not b_testEnded Then
                             Dim calcTest As New frmCalcTest
                             calcTest.edtSql.Text = str
                             calcTest.ShowDialog()
-                            b_has = calcTest.b_end
+                            b_testEnded = calcTest.b_end
                         End If
                         result = UIProxy.GetSingleValBySQL(str)
-                        hs.Add(str, result)
+                        sqlCache.Add(str, result)
                     Else
-                        result = hs(str).ToString()
+                        result = sqlCache(str).ToString()
 
                     End If
                     If result = "" Then
@@ -1261,159 +1261,159 @@ Public Class CGridControl
                 col.VisibleIndex = Val(dr.Item("COL_SEQ").ToString())
                 col.Width = Val(dr.Item("COL_WIDTH").ToString())
                 If dr.Item("DATA_TYPE").ToString() = "日期时间" Then
-                    Dim d As New DevExpress.XtraEditors.Repository.RepositoryItemDateEdit
+                    Dim dateEdit As New DevExpress.XtraEditors.Repository.RepositoryItemDateEdit
 
-                    d.DisplayFormat.FormatString = "f"
-                    d.DisplayFormat.FormatType = DevExpress.Utils.FormatType.DateTime
+                    dateEdit.DisplayFormat.FormatString = "f"
+                    dateEdit.DisplayFormat.FormatType = DevExpress.Utils.FormatType.DateTime
 
-                    d.EditFormat.FormatString = "f"
-                    d.EditFormat.FormatType = DevExpress.Utils.FormatType.DateTime
+                    dateEdit.EditFormat.FormatString = "f"
+                    dateEdit.EditFormat.FormatType = DevExpress.Utils.FormatType.DateTime
 
-                    d.Mask.EditMask = "f"
-                    d.ShowToday = True
-                    d.VistaDisplayMode = DevExpress.Utils.DefaultBoolean.True
-                    d.VistaEditTime = DevExpress.Utils.DefaultBoolean.True
-                    col.ColumnEdit = d
+                    dateEdit.Mask.EditMask = "f"
+                    dateEdit.ShowToday = True
+                    dateEdit.VistaDisplayMode = DevExpress.Utils.DefaultBoolean.True
+                    dateEdit.VistaEditTime = DevExpress.Utils.DefaultBoolean.True
+                    col.ColumnEdit = dateEdit
                 End If
 
                 If Val(dr.Item("B_GROUP").ToString()) - 1 >= 0 Then
                     col.GroupIndex = Val(dr.Item("B_GROUP").ToString()) - 1
                     grv.OptionsView.ShowGroupPanel = True
                 End If
-                Dim s As String = dr.Item("B_EDIT").ToString()
-                If s = "可编辑" Then
+                Dim editMode As String = dr.Item("B_EDIT").ToString()
+                If editMode = "可编辑" Then
                     col.OptionsColumn.AllowEdit = True
-                ElseIf s = "只读" Then
+                ElseIf editMode = "只读" Then
                     col.OptionsColumn.AllowEdit = False
                 End If
 
                 If dr.Item("COL_FOOT").ToString() = "求和" Then
                     col.SummaryItem.SummaryType = DevExpress.Data.SummaryItemType.Sum
                     If dr.Item("B_SUM_HEAD").ToString() = "1" Then
-                        Dim gCol As New GridGroupSummaryItem
-                        gCol.SummaryType = DevExpress.Data.SummaryItemType.Sum
+                        Dim groupSummary As New GridGroupSummaryItem
+                        groupSummary.SummaryType = DevExpress.Data.SummaryItemType.Sum
                         If dr.Item("COL_FOOT_FORMAT").ToString() <> "" AndAlso dr.Item("COL_FOOT_FORMAT").ToString().Contains("{0}") Then
-                            gCol.DisplayFormat = dr.Item("COL_CAPTION").ToString() + "：" + dr.Item("COL_FOOT_FORMAT").ToString()
+                            groupSummary.DisplayFormat = dr.Item("COL_CAPTION").ToString() + "：" + dr.Item("COL_FOOT_FORMAT").ToString()
                         End If
 
-                        gCol.FieldName = dr.Item("COL_FIELD").ToString()
+                        groupSummary.FieldName = dr.Item("COL_FIELD").ToString()
 
-                        grv.GroupSummary.Add(gCol)
+                        grv.GroupSummary.Add(groupSummary)
 
 
                     End If
                     If dr.Item("B_SUM_FOOT").ToString() = "1" Then
-                        Dim gCol As New GridGroupSummaryItem
-                        gCol.SummaryType = DevExpress.Data.SummaryItemType.Sum
+                        Dim groupSummary As New GridGroupSummaryItem
+                        groupSummary.SummaryType = DevExpress.Data.SummaryItemType.Sum
                         If dr.Item("COL_FOOT_FORMAT").ToString() <> "" AndAlso dr.Item("COL_FOOT_FORMAT").ToString().Contains("{0}") Then
-                            gCol.DisplayFormat = dr.Item("COL_FOOT_FORMAT").ToString()
+                            groupSummary.DisplayFormat = dr.Item("COL_FOOT_FORMAT").ToString()
                         End If
 
-                        gCol.FieldName = dr.Item("COL_FIELD").ToString()
-                        gCol.ShowInGroupColumnFooter = col
-                        grv.GroupSummary.Add(gCol)
+                        groupSummary.FieldName = dr.Item("COL_FIELD").ToString()
+                        groupSummary.ShowInGroupColumnFooter = col
+                        grv.GroupSummary.Add(groupSummary)
                     End If
 
                 ElseIf dr.Item("COL_FOOT").ToString() = "计数" Then
                     col.SummaryItem.SummaryType = DevExpress.Data.SummaryItemType.Count
                     If dr.Item("B_SUM_HEAD").ToString() = "1" Then
-                        Dim gCol As New GridGroupSummaryItem
-                        gCol.SummaryType = DevExpress.Data.SummaryItemType.Count
+                        Dim groupSummary As New GridGroupSummaryItem
+                        groupSummary.SummaryType = DevExpress.Data.SummaryItemType.Count
                         If dr.Item("COL_FOOT_FORMAT").ToString() <> "" AndAlso dr.Item("COL_FOOT_FORMAT").ToString().Contains("{0}") Then
-                            gCol.DisplayFormat = dr.Item("COL_CAPTION").ToString() + "：" + dr.Item("COL_FOOT_FORMAT").ToString()
+                            groupSummary.DisplayFormat = dr.Item("COL_CAPTION").ToString() + "：" + dr.Item("COL_FOOT_FORMAT").ToString()
                         End If
 
-                        gCol.FieldName = dr.Item("COL_FIELD").ToString()
-                        grv.GroupSummary.Add(gCol)
+                        groupSummary.FieldName = dr.Item("COL_FIELD").ToString()
+                        grv.GroupSummary.Add(groupSummary)
 
 
                     End If
                     If dr.Item("B_SUM_FOOT").ToString() = "1" Then
-                        Dim gCol As New GridGroupSummaryItem
-                        gCol.SummaryType = DevExpress.Data.SummaryItemType.Count
+                        Dim groupSummary As New GridGroupSummaryItem
+                        groupSummary.SummaryType = DevExpress.Data.SummaryItemType.Count
 
                         If dr.Item("COL_FOOT_FORMAT").ToString() <> "" AndAlso dr.Item("COL_FOOT_FORMAT").ToString().Contains("{0}") Then
-                            gCol.DisplayFormat = dr.Item("COL_FOOT_FORMAT").ToString()
+                            groupSummary.DisplayFormat = dr.Item("COL_FOOT_FORMAT").ToString()
                         End If
 
-                        gCol.FieldName = dr.Item("COL_FIELD").ToString()
-                        gCol.ShowInGroupColumnFooter = col
-                        grv.GroupSummary.Add(gCol)
+                        groupSummary.FieldName = dr.Item("COL_FIELD").ToString()
+                        groupSummary.ShowInGroupColumnFooter = col
+                        grv.GroupSummary.Add(groupSummary)
                     End If
                 ElseIf dr.Item("COL_FOOT").ToString() = "最大值" Then
                     col.SummaryItem.SummaryType = DevExpress.Data.SummaryItemType.Max
                     If dr.Item("B_SUM_HEAD").ToString() = "1" Then
-                        Dim gCol As New GridGroupSummaryItem
-                        gCol.SummaryType = DevExpress.Data.SummaryItemType.Max
+                        Dim groupSummary As New GridGroupSummaryItem
+                        groupSummary.SummaryType = DevExpress.Data.SummaryItemType.Max
                         If dr.Item("COL_FOOT_FORMAT").ToString() <> "" AndAlso dr.Item("COL_FOOT_FORMAT").ToString().Contains("{0}") Then
-                            gCol.DisplayFormat = dr.Item("COL_CAPTION").ToString() + "：" + dr.Item("COL_FOOT_FORMAT").ToString()
+                            groupSummary.DisplayFormat = dr.Item("COL_CAPTION").ToString() + "：" + dr.Item("COL_FOOT_FORMAT").ToString()
                         End If
 
-                        gCol.FieldName = dr.Item("COL_FIELD").ToString()
-                        grv.GroupSummary.Add(gCol)
+                        groupSummary.FieldName = dr.Item("COL_FIELD").ToString()
+                        grv.GroupSummary.Add(groupSummary)
 
 
                     End If
                     If dr.Item("B_SUM_FOOT").ToString() = "1" Then
-                        Dim gCol As New GridGroupSummaryItem
-                        gCol.SummaryType = DevExpress.Data.SummaryItemType.Max
+                        Dim groupSummary As New GridGroupSummaryItem
+                        groupSummary.SummaryType = DevExpress.Data.SummaryItemType.Max
                         If dr.Item("COL_FOOT_FORMAT").ToString() <> "" AndAlso dr.Item("COL_FOOT_FORMAT").ToString().Contains("{0}") Then
-                            gCol.DisplayFormat = dr.Item("COL_FOOT_FORMAT").ToString()
+                            groupSummary.DisplayFormat = dr.Item("COL_FOOT_FORMAT").ToString()
                         End If
 
-                        gCol.FieldName = dr.Item("COL_FIELD").ToString()
-                        gCol.ShowInGroupColumnFooter = col
-                        grv.GroupSummary.Add(gCol)
+                        groupSummary.FieldName = dr.Item("COL_FIELD").ToString()
+                        groupSummary.ShowInGroupColumnFooter = col
+                        grv.GroupSummary.Add(groupSummary)
                     End If
                 ElseIf dr.Item("COL_FOOT").ToString() = "最小值" Then
                     col.SummaryItem.SummaryType = DevExpress.Data.SummaryItemType.Min
                     If dr.Item("B_SUM_HEAD").ToString() = "1" Then
-                        Dim gCol As New GridGroupSummaryItem
-                        gCol.SummaryType = DevExpress.Data.SummaryItemType.Min
+                        Dim groupSummary As New GridGroupSummaryItem
+                        groupSummary.SummaryType = DevExpress.Data.SummaryItemType.Min
                         If dr.Item("COL_FOOT_FORMAT").ToString() <> "" AndAlso dr.Item("COL_FOOT_FORMAT").ToString().Contains("{0}") Then
-                            gCol.DisplayFormat = dr.Item("COL_CAPTION").ToString() + "：" + dr.Item("COL_FOOT_FORMAT").ToString()
+                            groupSummary.DisplayFormat = dr.Item("COL_CAPTION").ToString() + "：" + dr.Item("COL_FOOT_FORMAT").ToString()
                         End If
 
-                        gCol.FieldName = dr.Item("COL_FIELD").ToString()
-                        grv.GroupSummary.Add(gCol)
+                        groupSummary.FieldName = dr.Item("COL_FIELD").ToString()
+                        grv.GroupSummary.Add(groupSummary)
 
 
                     End If
                     If dr.Item("B_SUM_FOOT").ToString() = "1" Then
-                        Dim gCol As New GridGroupSummaryItem
-                        gCol.SummaryType = DevExpress.Data.SummaryItemType.Min
+                        Dim groupSummary As New GridGroupSummaryItem
+                        groupSummary.SummaryType = DevExpress.Data.SummaryItemType.Min
                         If dr.Item("COL_FOOT_FORMAT").ToString() <> "" AndAlso dr.Item("COL_FOOT_FORMAT").ToString().Contains("{0}") Then
-                            gCol.DisplayFormat = dr.Item("COL_FOOT_FORMAT").ToString()
+                            groupSummary.DisplayFormat = dr.Item("COL_FOOT_FORMAT").ToString()
                         End If
 
-                        gCol.FieldName = dr.Item("COL_FIELD").ToString()
-                        gCol.ShowInGroupColumnFooter = col
-                        grv.GroupSummary.Add(gCol)
+                        groupSummary.FieldName = dr.Item("COL_FIELD").ToString()
+                        groupSummary.ShowInGroupColumnFooter = col
+                        grv.GroupSummary.Add(groupSummary)
                     End If
                 ElseIf dr.Item("COL_FOOT").ToString() = "平均值" Then
                     col.SummaryItem.SummaryType = DevExpress.Data.SummaryItemType.Average
                     If dr.Item("B_SUM_HEAD").ToString() = "1" Then
-                        Dim gCol As New GridGroupSummaryItem
-                        gCol.SummaryType = DevExpress.Data.SummaryItemType.Average
+                        Dim groupSummary As New GridGroupSummaryItem
+                        groupSummary.SummaryType = DevExpress.Data.SummaryItemType.Average
                         If dr.Item("COL_FOOT_FORMAT").ToString() <> "" AndAlso dr.Item("COL_FOOT_FORMAT").ToString().Contains("{0}") Then
-                            gCol.DisplayFormat = dr.Item("COL_CAPTION").ToString() + "：" + dr.Item("COL_FOOT_FORMAT").ToString()
+                            groupSummary.DisplayFormat = dr.Item("COL_CAPTION").ToString() + "：" + dr.Item("COL_FOOT_FORMAT").ToString()
                         End If
 
-                        gCol.FieldName = dr.Item("COL_FIELD").ToString()
-                        grv.GroupSummary.Add(gCol)
+                        groupSummary.FieldName = dr.Item("COL_FIELD").ToString()
+                        grv.GroupSummary.Add(groupSummary)
 
 
                     End If
                     If dr.Item("B_SUM_FOOT").ToString() = "1" Then
-                        Dim gCol As New GridGroupSummaryItem
-                        gCol.SummaryType = DevExpress.Data.SummaryItemType.Average
+                        Dim groupSummary As New GridGroupSummaryItem
+                        groupSummary.SummaryType = DevExpress.Data.SummaryItemType.Average
                         If dr.Item("COL_FOOT_FORMAT").ToString() <> "" AndAlso dr.Item("COL_FOOT_FORMAT").ToString().Contains("{0}") Then
-                            gCol.DisplayFormat = dr.Item("COL_FOOT_FORMAT").ToString()
+                            groupSummary.DisplayFormat = dr.Item("COL_FOOT_FORMAT").ToString()
                         End If
 
-                        gCol.FieldName = dr.Item("COL_FIELD").ToString()
-                        gCol.ShowInGroupColumnFooter = col
-                        grv.GroupSummary.Add(gCol)
+                        groupSummary.FieldName = dr.Item("COL_FIELD").ToString()
+                        groupSummary.ShowInGroupColumnFooter = col
+                        grv.GroupSummary.Add(groupSummary)
                     End If
                 End If
                 If dr.Item("COL_FOOT_FORMAT").ToString() <> "" AndAlso dr.Item("COL_FOOT_FORMAT").ToString().Contains("{0}") Then
@@ -1540,8 +1540,8 @@ Public Class CGridControl
     Protected Overrides Sub OnKeyDown(ByVal e As System.Windows.Forms.KeyEventArgs)
         MyBase.OnKeyDown(e)
         If e.Control AndAlso e.KeyCode = Keys.C Then
-            Dim dcs() As DevExpress.XtraGrid.Views.Base.GridCell = DirectCast(MainView, GridView).GetSelectedCells()
-            If dcs.Length = 1 Then
+            Dim selectedCells() As DevExpress.XtraGrid.Views.Base.GridCell = DirectCast(MainView, GridView).GetSelectedCells()
+            If selectedCells.Length = 1 Then
                 Dim str As String = DirectCast(MainView, GridView).GetFocusedValue().ToString()
                 Clipboard.Clear()
                 If str <> "" Then
@@ -1552,8 +1552,8 @@ Public Class CGridControl
             End If
 
         ElseIf e.KeyCode = Keys.Delete Then
-            Dim dcs() As DevExpress.XtraGrid.Views.Base.GridCell = DirectCast(MainView, GridView).GetSelectedCells()
-            For Each dc As DevExpress.XtraGrid.Views.Base.GridCell In dcs
+            Dim selectedCells() As DevExpress.XtraGrid.Views.Base.GridCell = DirectCast(MainView, GridView).GetSelectedCells()
+            For Each dc As DevExpress.XtraGrid.Views.Base.GridCell In selectedCells
                 If getCellEditable(DirectCast(MainView, GridView).GetDataRow(dc.RowHandle), dc) Then
                     DirectCast(MainView, GridView).SetRowCellValue(dc.RowHandle, dc.Column.FieldName, System.DBNull.Value)
                 End If
@@ -1562,10 +1562,10 @@ Public Class CGridControl
 
         ElseIf e.Control AndAlso e.KeyCode = Keys.V Then
 
-            Dim dcs() As DevExpress.XtraGrid.Views.Base.GridCell = DirectCast(MainView, GridView).GetSelectedCells()
+            Dim selectedCells() As DevExpress.XtraGrid.Views.Base.GridCell = DirectCast(MainView, GridView).GetSelectedCells()
             Dim pasteDate As DateTime
             If Clipboard.GetText().Trim().Split(vbNewLine).Length > 1 Then
-                Dim cell As DevExpress.XtraGrid.Views.Base.GridCell = dcs(0)
+                Dim cell As DevExpress.XtraGrid.Views.Base.GridCell = selectedCells(0)
                 Dim rowOffset As Integer = 0
                 For Each item As String In Clipboard.GetText().Trim().Split(vbNewLine)
                     If getCellEditable(DirectCast(MainView, GridView).GetDataRow(cell.RowHandle + rowOffset), New DevExpress.XtraGrid.Views.Base.GridCell(cell.RowHandle + rowOffset, cell.Column)) Then
@@ -1574,7 +1574,7 @@ Public Class CGridControl
                     rowOffset = rowOffset + 1
                 Next
             ElseIf DateTime.TryParse(Clipboard.GetText(), pasteDate) Then
-                For Each dc As DevExpress.XtraGrid.Views.Base.GridCell In dcs
+                For Each dc As DevExpress.XtraGrid.Views.Base.GridCell In selectedCells
                     If getCellEditable(DirectCast(MainView, GridView).GetDataRow(dc.RowHandle), dc) Then
                         If DirectCast(MainView, GridView).Columns(dc.Column.FieldName).ColumnType.Name = "DateTime" Then
 
@@ -1583,7 +1583,7 @@ Public Class CGridControl
                     End If
                 Next
             Else
-                For Each dc As DevExpress.XtraGrid.Views.Base.GridCell In dcs
+                For Each dc As DevExpress.XtraGrid.Views.Base.GridCell In selectedCells
                     If getCellEditable(DirectCast(MainView, GridView).GetDataRow(dc.RowHandle), dc) Then
                         If DirectCast(MainView, GridView).Columns(dc.Column.FieldName).ColumnType.Name <> "DateTime" Then
                             DirectCast(MainView, GridView).SetRowCellValue(dc.RowHandle, dc.Column.FieldName, Clipboard.GetText().Trim())
@@ -1645,10 +1645,10 @@ Public Class CGridControl
         If Not GetRowEditable(row) Then
             Return False
         End If
-        Dim drcon As DataRow = ds.Tables("GRID_CAR").Select("COL_FIELD='" & fieldName & "'")(0)
-        If drcon("LOCK_ID").ToString() <> "" Then
+        Dim colConfig As DataRow = ds.Tables("GRID_CAR").Select("COL_FIELD='" & fieldName & "'")(0)
+        If colConfig("LOCK_ID").ToString() <> "" Then
 
-            Dim locks As String = drcon("LOCK_ID").ToString()
+            Dim locks As String = colConfig("LOCK_ID").ToString()
             For Each lock As String In locks.Split("/")
                 If row(lock).ToString() <> "" Then
                     Return False
@@ -1674,10 +1674,10 @@ Public Class CGridControl
         If row Is Nothing Then
             Return False
         End If
-        Dim drcon As DataRow = ds.Tables("GRID_CAR").Select("COL_FIELD='" & fieldName & "'")(0)
-        If drcon("LOCK_ID").ToString() <> "" Then
+        Dim colConfig As DataRow = ds.Tables("GRID_CAR").Select("COL_FIELD='" & fieldName & "'")(0)
+        If colConfig("LOCK_ID").ToString() <> "" Then
 
-            Dim locks As String = drcon("LOCK_ID").ToString()
+            Dim locks As String = colConfig("LOCK_ID").ToString()
             For Each lock As String In locks.Split("/")
                 If row(lock).ToString() <> "" Then
                     Return False
@@ -2065,9 +2065,9 @@ Public Class CGridControl
                     Continue For
                 End If
                 Dim rptval As String = ""
-                For Each dr1 As DataRow In MathDt.Rows
-                    If dr1.Item("B_CHK_RPT").ToString() = "1" Then
-                        rptval = rptval + dr.Item(dr1.Item("COL_FIELD").ToString()).ToString()
+                For Each chkCol As DataRow In MathDt.Rows
+                    If chkCol.Item("B_CHK_RPT").ToString() = "1" Then
+                        rptval = rptval + dr.Item(chkCol.Item("COL_FIELD").ToString()).ToString()
                     End If
                 Next
                 If rptval = "" Then
@@ -2079,9 +2079,9 @@ Public Class CGridControl
                         Continue For
                     End If
                     Dim rptval2 As String = ""
-                    For Each dr_3 As DataRow In MathDt.Rows
-                        If dr_3.Item("B_CHK_RPT").ToString() = "1" Then
-                            rptval2 = rptval2 + dr2.Item(dr_3.Item("COL_FIELD").ToString()).ToString()
+                    For Each chkCol As DataRow In MathDt.Rows
+                        If chkCol.Item("B_CHK_RPT").ToString() = "1" Then
+                            rptval2 = rptval2 + dr2.Item(chkCol.Item("COL_FIELD").ToString()).ToString()
                         End If
                     Next
                     If rptval2 = rptval Then
