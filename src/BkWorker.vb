@@ -9,7 +9,7 @@ Public Class BkWorker
     ''' Runs BkWorkerToDo on a new background thread, then raises BkWorkerInvoke on the thread that
     ''' owns the control passed to New.
     ''' </summary>
-    Dim pFrm As WaitDialogForm
+    Dim waitDialog As WaitDialogForm
 
     Dim m_Thread As Thread = Nothing
     Dim m_Controler As System.Windows.Forms.Control = Nothing
@@ -42,15 +42,15 @@ Public Class BkWorker
 
     Private Sub BkWorker_ToDo()
         Try
-            pFrm = New WaitDialogForm("系统正在努力加载,请稍候...", "提示")
+            waitDialog = New WaitDialogForm("系统正在努力加载,请稍候...", "提示")
             RaiseEvent BkWorkerToDo(m_Params)
             m_Controler.Invoke(CallBackInvoke, m_Params)
         Catch ex As Exception
             '出错处理: the error is shown on the control's thread, unless that control is gone
             If m_Controler.IsHandleCreated Then m_Controler.BeginInvoke(New MethodInvoker(Sub() MessageBox.Show(ex.Message)))
         Finally
-            pFrm.Close()
-            pFrm.Dispose()
+            waitDialog.Close()
+            waitDialog.Dispose()
         End Try
     End Sub
 

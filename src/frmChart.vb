@@ -113,17 +113,17 @@ Public Class frmChart
             For Each row As DataRow In dtSrc.Rows
                 ' MY_COL joins the group values with "_" as the chart argument. For example, "A"
                 ' and "2" build "_A_2", and the leading "_" is removed to give "A_2".
-                Dim v = ""
+                Dim argument = ""
                 For jj As Integer = 0 To dtSrc.Columns.Count - 1
                     If dtSrc.Columns(jj).Caption <> "MY_COL" Then
-                        v += "_" + row(dtSrc.Columns(jj).Caption).ToString
+                        argument += "_" + row(dtSrc.Columns(jj).Caption).ToString
                     End If
 
                 Next
-                If v.Length > 0 Then
-                    v = v.Remove(0, 1)
+                If argument.Length > 0 Then
+                    argument = argument.Remove(0, 1)
                 End If
-                row("MY_COL") = v
+                row("MY_COL") = argument
             Next
         End If
 
