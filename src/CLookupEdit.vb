@@ -20,7 +20,7 @@ Public Class CLookupEdit
     ''' Backspace is swallowed at key-press, so no characters are deleted from the search text.
     ''' </summary>
     Protected Overrides Sub OnKeyPress(ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        If e.KeyChar = Chr(8) Then
+        If e.KeyChar = ControlChars.Back Then
             e.Handled = True
         End If
         MyBase.OnKeyPress(e)
