@@ -910,10 +910,9 @@ Public Class CGridControl
         rstream = httpResp.GetResponseStream()
         reader = New IO.StreamReader(rstream)
         json = reader.ReadToEnd()
-        httpResp.Close()
+        rstream.Close()
         Dim jsonSerializer As New System.Web.Script.Serialization.JavaScriptSerializer
         Dim dcRet As Dictionary(Of String, Object) = jsonSerializer.DeserializeObject(json)
-        rstream.Close()
         If dcRet("code").ToString().ToUpper() <> "1" Then
             Return ""
         Else
@@ -951,10 +950,9 @@ Public Class CGridControl
             rstream = httpResp.GetResponseStream()
             reader = New IO.StreamReader(rstream)
             json = reader.ReadToEnd()
-            httpResp.Close()
+            rstream.Close()
             Dim jsonSerializer As New System.Web.Script.Serialization.JavaScriptSerializer
             Dim dcRet As Dictionary(Of String, Object) = jsonSerializer.DeserializeObject(json)
-            rstream.Close()
             If dcRet("code").ToString().ToUpper() <> "1" Then
                 Exit Sub
             End If
